@@ -1,0 +1,6 @@
+Partial Public Class frmSerienmail
+
+#Region "Declarations"
+
+#End Region
+End Class
