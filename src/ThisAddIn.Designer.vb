@@ -1,3 +1,20 @@
+Partial Public NotInheritable Class ThisAddIn
+    Inherits Global.Microsoft.Office.Tools.Outlook.OutlookAddInBase
+
+    Friend WithEvents Application As Global.Microsoft.Office.Interop.Outlook.Application
+
+    Public Sub New(ByVal factory As Global.Microsoft.Office.Tools.Outlook.Factory, ByVal serviceProvider As Global.System.IServiceProvider)
+        MyBase.New(factory, serviceProvider)
+        Globals.Factory = factory
+    End Sub
+
+    Public Overrides Sub Initialize()
+        MyBase.Initialize()
+        Me.Application = Me.GetHostItem(Of Global.Microsoft.Office.Interop.Outlook.Application)(GetType(Global.Microsoft.Office.Interop.Outlook.Application), "Application")
+        Globals.ThisAddIn = Me
+    End Sub
+End Class
+
 <Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
  Global.System.CodeDom.Compiler.GeneratedCodeAttribute("Microsoft.VisualStudio.Tools.Office.ProgrammingModel.dll", "16.0.0.0")>  _
 Friend NotInheritable Class Globals
@@ -88,13 +105,13 @@ Friend NotInheritable Class ThisFormRegionCollection
 
     Default Friend ReadOnly Property Item(ByVal explorer As Global.Microsoft.Office.Interop.Outlook.Explorer) As WindowFormRegionCollection
         Get
-            Return CType(Globals.ThisAddIn.GetFormRegions(explorer, GetType(Serienmail.WindowFormRegionCollection)), WindowFormRegionCollection)
+            Return CType(Globals.ThisAddIn.GetFormRegions(explorer, GetType(Global.Serienmail.WindowFormRegionCollection)), WindowFormRegionCollection)
         End Get
     End Property
 
     Default Friend ReadOnly Property Item(ByVal inspector As Global.Microsoft.Office.Interop.Outlook.Inspector) As WindowFormRegionCollection
         Get
-            Return CType(Globals.ThisAddIn.GetFormRegions(inspector, GetType(Serienmail.WindowFormRegionCollection)), WindowFormRegionCollection)
+            Return CType(Globals.ThisAddIn.GetFormRegions(inspector, GetType(Global.Serienmail.WindowFormRegionCollection)), WindowFormRegionCollection)
         End Get
     End Property
 

@@ -11,10 +11,15 @@ Public Class ThisAddIn
         Dim commands As New clsCommands
 
         commands.KillExcelDean()
+        clsFunctions.CheckLicense()
     End Sub
 
     Private Sub ThisAddIn_Shutdown() Handles Me.Shutdown
 
     End Sub
+
+    Protected Overrides Function CreateRibbonExtensibilityObject() As Microsoft.Office.Core.IRibbonExtensibility
+        Return New Ribbon()
+    End Function
 
 End Class

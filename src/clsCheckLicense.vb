@@ -1035,11 +1035,12 @@ Public Class clsCheckLicense
     Public Function DecodeHex(ByVal S As String) As Byte()
 
         Dim I As Integer
+        Dim Bytes(S.Length \ 2 - 1) As Byte
 
-        ReDim DecodeHex(S.Length \ 2 - 1)
         For I = 0 To S.Length - 2 Step 2
-            DecodeHex(I \ 2) = CByte(Val("&H" & S.Chars(I) & S.Chars(I + 1)))
+            Bytes(I \ 2) = CByte(Val("&H" & S.Chars(I) & S.Chars(I + 1)))
         Next
+        DecodeHex = Bytes
 
     End Function
 
@@ -1247,7 +1248,7 @@ Public Class clsCheckLicense
                                     LicenseValid = True
                                 End If
                             Else
-                                DeleteSetting("Serienmail", "ZalraRen", clsFunctions.GetRegKeyNextCheck)
+                                clsFunctions.DeleteVBSetting(clsFunctions.GetRegKeyNextCheck)
                             End If
                         End If
                     End If
@@ -1271,7 +1272,6 @@ Public Class clsCheckLicense
     End Function
 
     Private Async Function CheckUserLicense() As Task(Of Boolean)
-        CheckUserLicense = False
         Dim EmailAddress As String
         Dim CustomerFound As Boolean
         _ErrorMessage = Nothing
@@ -1301,7 +1301,7 @@ Public Class clsCheckLicense
 
             End Try
         End If
-        CheckUserLicense = CustomerFound
+        Return CustomerFound
     End Function
 
     Public Async Function GetCustomer(Email As String) As Task(Of clsLicense)
@@ -1341,7 +1341,7 @@ Public Class clsCheckLicense
         Catch ex As Exception
             Throw
         End Try
-        GetCustomer = License
+        Return License
     End Function
 
 End Class

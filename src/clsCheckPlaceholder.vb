@@ -219,7 +219,7 @@ Public Class clsCheckPlaceholder
         End If
       End If
       If Not IsOK Then _MissingPlaceholder = True
-      objPlaceholder.ExistingInDatasource = IsOK
+      objPlaceholder.IsPlaceholderOk = IsOK
       _Placeholders.Add(objPlaceholder)
       iCount = iCount + 1
     Next

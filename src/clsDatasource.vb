@@ -18,7 +18,7 @@ Public Class clsDatasource
   Private Const _cBracketOpen As String = "["
   Private Const _cBracketClose As String = "]"
   Private Const _cTop As String = " TOP "
-  Private Const _cColumnNameID As String = "ID"
+  Private Const _cColumnNameID As String = "SerienmailID"
   Private Const _cBlank As String = " "
 
   Private _Filename As String
@@ -101,7 +101,7 @@ Public Class clsDatasource
             adaRecipients.Fill(_dtRecipients)
 
             ' The ID column is added after Fill, so it becomes the last column and is numbered in
-            ' the order the rows were read. A source column already named ID makes the add fail,
+            ' the order the rows were read. A source column already named SerienmailID makes the add fail,
             ' and that error is rethrown below.
             AddDataColumnForPrimaryKey()
             FillDataColumnPrimaryKey()

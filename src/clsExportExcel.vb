@@ -44,9 +44,9 @@ Public Class clsExportExcel
 
         If _excApp Is Nothing Then
             Try
-                ' Starts a new Excel process from its class ID; _IsNewTask records that this class
+                ' Starts a new Excel process from its ProgId; _IsNewTask records that this class
                 ' started it rather than attaching.
-                _excApp = CType(Activator.CreateInstance(Marshal.GetTypeFromCLSID(New Guid("00024500-0000-0000-C000-000000000046"))), Microsoft.Office.Interop.Excel.Application) 'Neue Aufgabe/Prozess starten
+                _excApp = CType(CreateObject("Excel.Application"), Microsoft.Office.Interop.Excel.Application) 'Neue Aufgabe/Prozess starten
                 _IsNewTask = True
                 RaiseEvent NewTask()
             Catch e As Exception

@@ -1,3 +1,4 @@
+Imports Serienmail.clsFunctions
 Public Class frmLizenz
 
     ''' <summary>

@@ -145,7 +145,7 @@ Partial Public Class frmSerienmail
 
                     ' The header property count is shown only when an email header exists and the
                     ' edition is Professional or the demo flag is set.
-                    If _IsWithEmailHeader AndAlso (pEditionType = enumEditionType.Professional Or _IsDemoVersion) Then
+                    If _IsWithEmailHeader AndAlso (pEditionType = enEditionType.Professional Or _IsDemoVersion) Then
                         tboMaxEmailHeaderProperties.Text = _CountEmailHeaderColumns.ToString
                         lblMaxEmailHeaderProperties.Visible = True
                         tboMaxEmailHeaderProperties.Visible = True

@@ -368,6 +368,7 @@ Partial Public Class frmSerienmail
             ' set to False, before any later checks change them.
             datasource2.AdditionalColumns = ", True AS SendEmail, False AS Duplicate, False AS ErrorInRow, True AS ExcelVisible"
             _dtRecipients = datasource2.GetRecords(maximumrecords)
+            _dtRecipients.Columns.Add(_cColumnErrorHint, GetType(String))
             If _dtRecipients.Rows.Count = 0 Then
                 _ErrorMessage = _ErrorNoRecords
                 bReturn = False

@@ -8,6 +8,10 @@ Module modDefinitions
         Demo = 1
         Valid = 2
         NotValid = 3
+        ' Names used by clsCheckLicense for the same states
+        LicenseRegisteredTrial = Valid
+        LicenseExpired = NotValid
+        LicenseNotRegistered = Demo
     End Enum
 
     Public Enum enWorkbookFileFormat
@@ -29,12 +33,25 @@ Module modDefinitions
         EmailRegistration
         EmailLicenseFile
         SidLicenseFile
+        ' Names used by clsCheckLicense for the same bases
+        LicenseBaseHardware = HardwareLicenseFile
+        LicenseBaseEmail = EmailRegistration
+        LicenseBaseEmailFile = EmailLicenseFile
+        LicenseBaseSid = SidLicenseFile
     End Enum
 
     Public Enum enLicenseBaseType
         Hardwarecode = 1
         Email = 2
         Sid = 3
+    End Enum
+
+    ''' <summary>
+    ''' Edition of the licence, as held in pEditionType.
+    ''' </summary>
+    Public Enum enEditionType
+        Standard = 0
+        Professional = 1
     End Enum
 
     Public Enum enGreetingCompletion

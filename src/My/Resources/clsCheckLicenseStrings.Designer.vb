@@ -68,6 +68,54 @@ Namespace My.Resources
             End Get
         End Property
         
+        Friend Shared ReadOnly Property ErrorMessageEmailAddressCodeInvalid() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageEmailAddressCodeInvalid", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageHardwareCodeInvalid() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageHardwareCodeInvalid", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageHardwareNotInLicenseFile() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageHardwareNotInLicenseFile", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageLicenseVersionNotNumeric() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageLicenseVersionNotNumeric", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageMissingLicenseInformation() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageMissingLicenseInformation", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageSidCodeInvalid() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageSidCodeInvalid", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageSidNotInLicenseFile() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageSidNotInLicenseFile", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMessageWrongVersion() As String
+            Get
+                Return ResourceManager.GetString("ErrorMessageWrongVersion", resourceCulture)
+            End Get
+        End Property
+        
         Friend Shared ReadOnly Property ErrorStructureFile() As String
             Get
                 Return ResourceManager.GetString("ErrorStructureFile", resourceCulture)

@@ -74,6 +74,24 @@ Namespace My.Resources
             End Get
         End Property
         
+        Friend Shared ReadOnly Property ErrorMissingAttachment() As String
+            Get
+                Return ResourceManager.GetString("ErrorMissingAttachment", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMissingEmailAddress() As String
+            Get
+                Return ResourceManager.GetString("ErrorMissingEmailAddress", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMissingLinkText() As String
+            Get
+                Return ResourceManager.GetString("ErrorMissingLinkText", resourceCulture)
+            End Get
+        End Property
+        
         Friend Shared ReadOnly Property ErrorNoEmailAddress() As String
             Get
                 Return ResourceManager.GetString("ErrorNoEmailAddress", resourceCulture)

@@ -180,6 +180,12 @@ Namespace My.Resources
             End Get
         End Property
         
+        Friend Shared ReadOnly Property Record() As String
+            Get
+                Return ResourceManager.GetString("Record", resourceCulture)
+            End Get
+        End Property
+        
         Friend Shared ReadOnly Property Salutations() As String
             Get
                 Return ResourceManager.GetString("Salutations", resourceCulture)

@@ -1,0 +1,111 @@
+Option Strict On
+Option Explicit On
+
+Namespace My.Resources
+    
+    '''<summary>
+    '''  Eine stark typisierte Ressourcenklasse zum Suchen von lokalisierten Zeichenfolgen usw.
+    '''</summary>
+    <Global.System.CodeDom.Compiler.GeneratedCodeAttribute("System.Resources.Tools.StronglyTypedResourceBuilder", "16.0.0.0"),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Class clsCheckPlaceholderStrings
+        
+        Private Shared resourceMan As Global.System.Resources.ResourceManager
+        
+        Private Shared resourceCulture As Global.System.Globalization.CultureInfo
+        
+        <Global.System.Diagnostics.CodeAnalysis.SuppressMessageAttribute("Microsoft.Performance", "CA1811:AvoidUncalledPrivateCode")>  _
+        Friend Sub New()
+            MyBase.New
+        End Sub
+        
+        '''<summary>
+        '''  Gibt die zwischengespeicherte ResourceManager-Instanz zurück, die von dieser Klasse verwendet wird.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
+            Get
+                If Object.ReferenceEquals(resourceMan, Nothing) Then
+                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("Serienmail.clsCheckPlaceholderStrings", GetType(clsCheckPlaceholderStrings).Assembly)
+                    resourceMan = temp
+                End If
+                Return resourceMan
+            End Get
+        End Property
+        
+        '''<summary>
+        '''  Überschreibt die CurrentUICulture-Eigenschaft des aktuellen Threads für alle
+        '''  Ressourcenzuordnungen, die diese stark typisierte Ressourcenklasse verwenden.
+        '''</summary>
+        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>  _
+        Friend Shared Property Culture() As Global.System.Globalization.CultureInfo
+            Get
+                Return resourceCulture
+            End Get
+            Set
+                resourceCulture = value
+            End Set
+        End Property
+        
+        Friend Shared ReadOnly Property Address() As String
+            Get
+                Return ResourceManager.GetString("Address", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property cOr() As String
+            Get
+                Return ResourceManager.GetString("cOr", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property cTo() As String
+            Get
+                Return ResourceManager.GetString("cTo", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrLinkInSubject() As String
+            Get
+                Return ResourceManager.GetString("ErrLinkInSubject", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorAttachment() As String
+            Get
+                Return ResourceManager.GetString("ErrorAttachment", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorLinkType() As String
+            Get
+                Return ResourceManager.GetString("ErrorLinkType", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorMissingColumn() As String
+            Get
+                Return ResourceManager.GetString("ErrorMissingColumn", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorNotInDatasource() As String
+            Get
+                Return ResourceManager.GetString("ErrorNotInDatasource", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property ErrorSpaces() As String
+            Get
+                Return ResourceManager.GetString("ErrorSpaces", resourceCulture)
+            End Get
+        End Property
+        
+        Friend Shared ReadOnly Property Subject() As String
+            Get
+                Return ResourceManager.GetString("Subject", resourceCulture)
+            End Get
+        End Property
+    End Class
+End Namespace
