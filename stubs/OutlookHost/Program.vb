@@ -133,12 +133,12 @@ Friend Class RibbonBar
         Return _ribbon.GetType().InvokeMember(name, BindingFlags.InvokeMethod Or BindingFlags.Public Or BindingFlags.Instance, Nothing, _ribbon, {argument})
     End Function
 
-    Public Sub Invalidate() Implements IRibbonUI.Invalidate
+    Public Sub InvalidateRibbon() Implements IRibbonUI.Invalidate
         If _xml IsNot Nothing Then Build()
     End Sub
 
     Public Sub InvalidateControl(ControlID As String) Implements IRibbonUI.InvalidateControl
-        Invalidate()
+        InvalidateRibbon()
     End Sub
 End Class
 
@@ -199,6 +199,8 @@ Friend Class ExplorerForm
     Public Sub New(ribbon As IRibbonExtensibility)
         Text = "Posteingang - Outlook"
         Size = New Size(700, 450)
+        StartPosition = FormStartPosition.Manual
+        Location = New Point(0, 520)
         _folders.Items.AddRange(New Object() {
             App.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox),
             App.Session.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderContacts),
@@ -220,7 +222,7 @@ Friend Class ExplorerForm
             _items.Items.Add(New ItemEntry(item))
         Next
         ' Office re-reads getVisible of the tabs when the folder changes.
-        _bar.Invalidate()
+        _bar.InvalidateRibbon()
     End Sub
 
     Private Sub SelectionChange(sender As Object, e As EventArgs)
