@@ -496,7 +496,7 @@ Public Class clsContacts
     ' For unknown gender, only the fallback greeting can result, and only when the last name is
     ' empty; otherwise the greeting is an empty string.
     If enContactGender <> enGender.Unknown Then
-      If _GreetingCompletion = enGreetingCompletion.WithoutCompletion AndAlso
+      If _GreetingCompletion = enGreetingCompletion.WithLastName AndAlso
           Not String.IsNullOrEmpty(Title) Then
         If Title.IndexOf("Prof") >= 0 Then
           strTitle = "Professor" & Space(1)
