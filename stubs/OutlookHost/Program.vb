@@ -167,6 +167,11 @@ Friend Class ComposeForm
         Controls.Add(New Label With {.Text = "An:", .Dock = DockStyle.Top, .AutoSize = True})
         Controls.Add(bar)
         AddHandler Activated, Sub() _inspector.Activate()
+        ' The body box is the mail's editor: what is typed goes to the item at once, and what the
+        ' add-in types into the item from a modeless window (insert placeholder) shows when idle.
+        AddHandler _body.TextChanged, Sub() If _mail.Body <> _body.Text Then _mail.Body = _body.Text
+        AddHandler System.Windows.Forms.Application.Idle, AddressOf SyncBody
+        AddHandler FormClosed, Sub() RemoveHandler System.Windows.Forms.Application.Idle, AddressOf SyncBody
         AddHandler _inspector.Close, Sub() BeginInvoke(New MethodInvoker(AddressOf Close))
     End Sub
 
@@ -183,7 +188,16 @@ Friend Class ComposeForm
     Private Sub FromMail()
         _to.Text = _mail.To
         _subject.Text = _mail.Subject
-        _body.Text = _mail.Body
+        SyncBody(Nothing, Nothing)
+    End Sub
+
+    Private Sub SyncBody(sender As Object, e As EventArgs)
+        If _body.Text = _mail.Body Then
+            _inspector.CaretPosition = _body.SelectionStart
+        Else
+            _body.Text = _mail.Body
+            _body.SelectionStart = Math.Max(0, _inspector.CaretPosition)
+        End If
     End Sub
 End Class
 
