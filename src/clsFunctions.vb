@@ -1118,8 +1118,9 @@ Public Class clsFunctions
     ''' <remarks></remarks>
     Public Shared Function GetSidCurrentUser() As String
         ' Returns the SID in its S-1-5-... string form for the Windows identity the Outlook
-        ' process runs under.
-        Return WindowsIdentity.GetCurrent.User.ToString
+        ' process runs under. Mono has no Windows SID (User throws); there the identity's token is
+        ' the Unix uid, given as the Unix-user SID S-1-22-1-<uid>.
+        Return If(Type.GetType("Mono.Runtime") Is Nothing, WindowsIdentity.GetCurrent.User.ToString, "S-1-22-1-" & WindowsIdentity.GetCurrent.Token.ToString)
     End Function
 
 #End Region
