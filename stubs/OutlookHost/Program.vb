@@ -14,6 +14,14 @@ Module Program
 
     <STAThread>
     Sub Main(args As String())
+        ' Outlook is no .NET program, so an add-in there has no entry assembly and My.Application.Info
+        ' (the version in the about dialog and the mails) is the add-in's: so in a second domain here.
+        If AppDomain.CurrentDomain.IsDefaultAppDomain() Then
+            Dim outlookDomain = AppDomain.CreateDomain("Outlook", Nothing, AppDomain.CurrentDomain.SetupInformation)
+            outlookDomain.SetData("args", args)
+            outlookDomain.DoCallBack(AddressOf MainInOutlookDomain)
+            Return
+        End If
         System.Windows.Forms.Application.EnableVisualStyles()
         App = New Outlook.Application With {
             .AccountAddress = Setting(args, "AccountAddress"),
@@ -36,6 +44,10 @@ Module Program
         Dim explorer As New ExplorerForm(ribbon)
         System.Windows.Forms.Application.Run(explorer)
         addIn.OnShutdown()
+    End Sub
+
+    Private Sub MainInOutlookDomain()
+        Main(CType(AppDomain.CurrentDomain.GetData("args"), String()))
     End Sub
 
     Private Function Setting(args As String(), key As String) As String
