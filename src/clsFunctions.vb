@@ -969,7 +969,8 @@ Public Class clsFunctions
     Public Shared Sub FollowHyperlink(Hyperlink As String)
         ' Under .NET Framework, Process.Start hands a URL to the Windows shell, which opens it in
         ' the default browser; a target that cannot be opened raises an exception in the caller.
-        Process.Start(Hyperlink)
+        ' Mono's Process.Start has no shell to hand it to, so there xdg-open gets it.
+        If Type.GetType("Mono.Runtime") Is Nothing Then Process.Start(Hyperlink) Else Process.Start("xdg-open", """" & Hyperlink & """")
     End Sub
 
 #End Region

@@ -22,12 +22,12 @@ Public Class frmInfo
     End Sub
 
     ''' <summary>
-    ''' Passes the URI to Process.Start, which lets the shell open it in the default browser or mail
-    ''' client. Any exception is shown in an error box instead of leaving the click handler.
+    ''' Passes the URI to clsFunctions.FollowHyperlink, which lets the shell open it in the default
+    ''' browser or mail client. Any exception is shown in an error box instead of leaving the click handler.
     ''' </summary>
     Private Sub LinkClicked(ByVal Link As String)
         Try
-            Call System.Diagnostics.Process.Start(Link)
+            clsFunctions.FollowHyperlink(Link)
         Catch exErr As Exception
             System.Windows.Forms.MessageBox.Show(exErr.Message, "Serienmail", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try

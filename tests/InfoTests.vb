@@ -37,6 +37,24 @@ Public Class InfoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub RemoteSupportPageGoesToTheShell()
+        ' xdg-open hands a URL to $BROWSER when no desktop is running: here a script that notes it.
+        Dim opened = Path.Combine(AddIn.Folder, "opened.txt")
+        Dim browser = Path.Combine(AddIn.Folder, "browser.sh")
+        File.WriteAllText(browser, "#!/bin/sh" & vbLf & "echo ""$1"" > '" & opened & "'" & vbLf)
+        Process.Start("chmod", "+x " & browser).WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", browser)
+
+        AddIn.Ribbon.LoadTeamViewer(Nothing)
+
+        Dim waited = Stopwatch.StartNew()
+        Do Until File.Exists(opened) OrElse waited.ElapsedMilliseconds > 10000
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Equal("https://get.teamviewer.com/zalraren", File.ReadAllText(opened).Trim())
+    End Sub
+
     <Theory>
     <InlineData(Outlook.OlAccountType.olExchange, "Exchange")>
     <InlineData(Outlook.OlAccountType.olImap, "IMAP")>
