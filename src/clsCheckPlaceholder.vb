@@ -150,8 +150,9 @@ Public Class clsCheckPlaceholder
       strPlatzhalter = match.ToString.Replace(_cPercent & _cPercent, String.Empty)
       objPlaceholder.PlaceholderName = strPlatzhalter
       If Regex.IsMatch(strPlatzhalter, Hyperlinks.ToString, RegexOptions.IgnoreCase) Then
-        ' Links are allowed only in the mail text. In the subject they are flagged as errors.
-        If _MailRange = enMailRange.Text Then
+        ' Links are allowed only in the mail text (plain, or HTML, which frmSerienmail passes as
+        ' 2). In the subject they are flagged as errors.
+        If _MailRange <> enMailRange.Subject Then
           Dim Number As Integer
           Dim IsOKHyperlink As Boolean
           Dim IsOKMailTo As Boolean

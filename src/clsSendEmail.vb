@@ -937,9 +937,9 @@ Public Class clsSendEmail
                                 If _DelayAfterRecords > 0 AndAlso Counter > _DelayAfterRecords Then
                                     ' Integer division groups rows into blocks. With
                                     ' DelayAfterRecords 50 and DelayInMinutes 10: rows 1–50 go at
-                                    ' once, rows 51–99 get now+10 minutes (51\50=1), and row 100
-                                    ' plus rows up to 149 get now+20 minutes (100\50=2).
-                                    Multiplicator = CInt(Counter \ _DelayAfterRecords)
+                                    ' once, rows 51–100 get now+10 minutes (50\50=1), and rows
+                                    ' 101–150 get now+20 minutes (100\50=2).
+                                    Multiplicator = CInt((Counter - 1) \ _DelayAfterRecords)
                                     olItem.DeferredDeliveryTime = DateAndTime.Now.AddMinutes(_DelayInMinutes * Multiplicator)
                                 End If
 
