@@ -973,7 +973,9 @@ Partial Public Class frmSerienmail
 
                 If values.Length > 0 Then
 
-                    For Each value As String In values
+                    ' Mono's registry lists the names in hash order; by length, then text, gives
+                    ' Datenquelle1..20 in number order, as DeleteRegistryKey (list index + 1) expects.
+                    For Each value As String In values.OrderBy(Function(v) v.Length).ThenBy(Function(v) v)
 
                         ' Only values whose names start with "Datenquelle" are treated as recent
                         ' workbooks. The match is case-sensitive.
