@@ -472,12 +472,12 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 				End If
 			End If
 
-			' When connected, the body goes in as separate paragraphs that include the edition;
-			' otherwise it goes in as one plain-text string.
+			' When connected, the body goes in as separate paragraphs; otherwise it goes in as
+			' one plain-text string. Both name the edition.
 			If pIsOutlookVbaAddInConnected Then
 				objNewMail.BodyParagraphs = Me.GetBodyParagraphs(IsEmailAddressDomainFromEc, Edition)
 			Else
-				objNewMail.BodyText = Me.GetBodyText(IsEmailAddressDomainFromEc)
+				objNewMail.BodyText = Me.GetBodyText(IsEmailAddressDomainFromEc, Edition)
 			End If
 
 			objNewMail.CreateNewMail(True)
@@ -522,12 +522,12 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 	''' Same paragraphs as GetBodyParagraphs, each followed by a blank line. The VAT line, when
 	''' present, comes last with no blank line after it.
 	''' </summary>
-	Private Function GetBodyText(IsEmailAddressDomainFromEc As Boolean) As String
+	Private Function GetBodyText(IsEmailAddressDomainFromEc As Boolean, Edition As String) As String
 		Dim sb As New StringBuilder
 		With sb
 			.AppendLine(_GreetingText)
 			.AppendLine()
-			.AppendLine(_OrderText)
+			.AppendLine(String.Format(_OrderText, Edition))
 			.AppendLine()
 			.AppendLine(_CountLicensesText)
 			.AppendLine()
