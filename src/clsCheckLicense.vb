@@ -848,7 +848,7 @@ Public Class clsCheckLicense
                 End If
             Next
             If Not _ExistsEmailAddressInLicenseFile Then
-                _ErrorMessage = ErrorMessageEmailAddressNotInLicenseFile
+                _ErrorMessage = String.Format(ErrorMessageEmailAddressNotInLicenseFile, CurrentEmailAddress)
             End If
 
             If IsLicenseEmailValid Then
