@@ -562,10 +562,9 @@ Public Class frmLizenzUser
             Me.btnSave.Enabled = blnFileIsValid
 
         Catch exc As Exception
-            ' Any exception during loading marks the shared licence state as not valid and, like
-            ' an invalid file, disables Save. The catch leaves the form's check boxes as they were.
+            ' Any exception during loading marks the shared licence state as not valid. The catch
+            ' leaves the form's check boxes as they were.
             pLicenseState = enLicenseState.NotValid
-            Me.btnSave.Enabled = False
             MessageBox.Show(exc.Message, "Serienmail", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
 
