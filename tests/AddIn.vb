@@ -29,6 +29,10 @@ Public Module AddIn
         Ribbon = CType(ThisAddIn.RequestService(GetType(IRibbonExtensibility).GUID), Serienmail.Ribbon)
     End Sub
 
+    ''' <summary>Touching the module starts the add-in (its Sub New).</summary>
+    Public Sub Start()
+    End Sub
+
     ''' <summary>A new mail in an active compose window, as the host's compose window makes it.</summary>
     Public Function ComposeMail(subject As String, body As String) As Outlook.MailItem
         Dim mail As Outlook.MailItem = App.CreateItem(Outlook.OlItemType.olMailItem)
@@ -81,3 +85,10 @@ Public Module AddIn
         End Function
     End Class
 End Module
+
+''' <summary>Every test class derives from this, so the add-in runs before a test opens a form.</summary>
+Public MustInherit Class AddInTests
+    Protected Sub New()
+        AddIn.Start()
+    End Sub
+End Class

@@ -4,6 +4,7 @@ Imports Strings = Serienmail.My.Resources.frmExportContactsStrings
 
 ''' <summary>Export of Outlook contacts to Excel (contact tab, frmExportContacts, clsContacts, clsExportExcel).</summary>
 Public Class ContactsTests
+    Inherits AddInTests
     ''' <summary>The fixture's contacts file, written before the Contacts folder is first read; made current in the explorer.</summary>
     Private Shared Sub UseContactsFolder()
         If Not File.Exists(AddIn.App.ContactsFile) Then File.WriteAllLines(AddIn.App.ContactsFile, {

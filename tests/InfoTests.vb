@@ -2,6 +2,7 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 
 ' The dialogs are opened modeless here (the ribbon shows them modally), so their Load runs as from the ribbon.
 Public Class InfoTests
+    Inherits AddInTests
     <Fact>
     Public Sub AboutShowsTheAddInVersion()
         Using form As New Serienmail.frmInfo

@@ -4,6 +4,7 @@ Imports Serienmail
 
 ''' <summary>Licence check at start and the licence dialog (frmLizenzUser, Ribbon's request mails, clsCheckLicense).</summary>
 Public Class LicenseTests
+    Inherits AddInTests
     Private Shared Function Invoke(target As Object, name As String, ParamArray args As Object()) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
     End Function

@@ -1,6 +1,7 @@
 Imports ClosedXML.Excel
 
 Public Class PlaceholderTests
+    Inherits AddInTests
     <Fact>
     Public Sub TestEmailSendsAnUnmergedCopyToTheOwnAddress()
         AddIn.ClearOutbox()

@@ -8,6 +8,7 @@ Imports Serienmail
 ''' handler and sending code, then the rules it rests on.
 ''' </summary>
 Public Class SerienmailTests
+    Inherits AddInTests
     Private Const Flags As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance
 
     ''' <summary>A workbook with the sheet "Kunden"; each row is ';'-separated, an empty cell stays empty.</summary>

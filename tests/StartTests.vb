@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.Xml.Linq
 
 Public Class StartTests
+    Inherits AddInTests
     <Fact>
     Public Sub ComposeRibbonActionsArePublicMethodsOfRibbon()
         Dim xml = XDocument.Parse(AddIn.Ribbon.GetCustomUI("Microsoft.Outlook.Mail.Compose"))
