@@ -17,17 +17,20 @@ Public Class PlaceholderTests
         Assert.Equal("kunde@example.org", mail.To)
     End Sub
 
-    ' The wizard from the ribbon: workbook, worksheet, column; btnInsert types at the caret.
+    ' The wizard from the ribbon: workbook, worksheet, column; btnInsert types at the caret, but
+    ' refuses an attachment column or an odd name with a message (closed here by a timer).
     <Theory>
     <InlineData("Name", "Hallo %%Name%%, bis bald")>
     <InlineData("Vor-/Nachname", "Hallo %%Vor-/Nachname%%, bis bald")>
     <InlineData("Link2_Ordner", "Hallo %%Link2%%, bis bald")>
+    <InlineData("Anlage1", "Hallo , bis bald")>
+    <InlineData("Preis (€)", "Hallo , bis bald")>
     Public Sub InsertPlaceholderTypesTheChosenColumnAtTheCaret(column As String, expected As String)
         Dim workbook = Path.Combine(AddIn.Folder, "Platzhalter.xlsx")
         Using wb As New XLWorkbook()
             Dim ws = wb.Worksheets.Add("Adressen")
-            ws.Cell(1, 1).InsertData({New Object() {"Name", "Vor-/Nachname", "Link2_Ordner", "EMail"},
-                                      New Object() {"Meier", "Eva Meier", "C:\Daten", "eva@example.org"}})
+            ws.Cell(1, 1).InsertData({New Object() {"Name", "Vor-/Nachname", "Link2_Ordner", "Anlage1", "Preis (€)", "EMail"},
+                                      New Object() {"Meier", "Eva Meier", "C:\Daten", "a.pdf", "10", "eva@example.org"}})
             wb.SaveAs(workbook)
         End Using
         Dim mail = AddIn.ComposeMail("Betreff", "Hallo , bis bald")
@@ -35,6 +38,8 @@ Public Class PlaceholderTests
 
         AddIn.Ribbon.StartInsertPlaceholder(Nothing)
         Dim form = Application.OpenForms.OfType(Of Serienmail.frmInsertPlaceholder)().Single()
+        Dim timer As New Timer With {.Interval = 100, .Enabled = True}
+        AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
         Try
             form.tboWorkbook.Text = workbook
             form.b_next.PerformClick()
@@ -43,6 +48,7 @@ Public Class PlaceholderTests
             form.lboColumns.SelectedIndex = form.lboColumns.FindStringExact(column)
             form.btnInsert.PerformClick()
         Finally
+            timer.Dispose()
             form.Close()
         End Try
 
