@@ -33,6 +33,16 @@ Public Module AddIn
     Public Sub Start()
     End Sub
 
+    ''' <summary>
+    ''' While the form is open, a timer closes every modal message box (a refused step would block
+    ''' the run otherwise).
+    ''' </summary>
+    Public Sub CloseMessageBoxesWhileOpen(form As Form)
+        Dim timer As New Timer With {.Interval = 100, .Enabled = True}
+        AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+        AddHandler form.FormClosed, Sub() timer.Dispose()
+    End Sub
+
     ''' <summary>A new mail in an active compose window, as the host's compose window makes it.</summary>
     Public Function ComposeMail(subject As String, body As String) As Outlook.MailItem
         Dim mail As Outlook.MailItem = App.CreateItem(Outlook.OlItemType.olMailItem)

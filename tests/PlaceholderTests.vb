@@ -38,8 +38,7 @@ Public Class PlaceholderTests
 
         AddIn.Ribbon.StartInsertPlaceholder(Nothing)
         Dim form = Application.OpenForms.OfType(Of Serienmail.frmInsertPlaceholder)().Single()
-        Dim timer As New Timer With {.Interval = 100, .Enabled = True}
-        AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
+        AddIn.CloseMessageBoxesWhileOpen(form)
         Try
             form.tboWorkbook.Text = workbook
             form.b_next.PerformClick()
@@ -48,7 +47,6 @@ Public Class PlaceholderTests
             form.lboColumns.SelectedIndex = form.lboColumns.FindStringExact(column)
             form.btnInsert.PerformClick()
         Finally
-            timer.Dispose()
             form.Close()
         End Try
 

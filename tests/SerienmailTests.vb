@@ -37,9 +37,7 @@ Public Class SerienmailTests
         form.Show()
         Assert.False(form.b_finish.Enabled Or form.b_2.Enabled)
         form.tboWorkbook.Text = file
-        Dim timer As New System.Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
-        AddHandler timer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
-        AddHandler form.FormClosed, Sub() timer.Dispose()
+        AddIn.CloseMessageBoxesWhileOpen(form)
         For i = 1 To nexts
             [Call](form, "b_next_Click", form.b_next, EventArgs.Empty)
         Next
