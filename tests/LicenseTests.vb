@@ -81,6 +81,25 @@ Public Class LicenseTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub OnlineCheckThatCannotReachTheServerLeavesTheLicenceUnchecked()
+        Dim state = pLicenseState
+        Using form As New frmCheckAzureFunction With {.Email = "anwender@localhost"}
+            form.Show()
+            Dim until = Now.AddSeconds(60)
+            Do While form.tboErgebnis.Text = "" AndAlso Now < until   ' the check runs asynchronously
+                Application.DoEvents()
+                Threading.Thread.Sleep(50)
+            Loop
+            Assert.NotEmpty(form.tboErgebnis.Text)
+            Assert.Equal(state, pLicenseState)
+            Assert.NotEqual(enLicenseState.Valid, pLicenseState)
+            Assert.Equal("", clsFunctions.GetVBSetting(clsFunctions.GetRegKeyNextCheck()))
+            Invoke(form, "btnOK_Click", form.btnOK, EventArgs.Empty)
+            Assert.NotEqual(DialogResult.OK, form.DialogResult)
+        End Using
+    End Sub
+
     ''' <summary>The move the set-aside key makes once the user agrees (the question itself is a message box).</summary>
     <Fact>
     Public Sub SetAsideMovesTheLicenceFileToSaveXml()

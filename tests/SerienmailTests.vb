@@ -85,6 +85,99 @@ Public Class SerienmailTests
         Assert.InRange(Date.Parse(mails(1)("DeferredDelivery")), Now.AddMinutes(8), Now.AddMinutes(11))
     End Sub
 
+    <Fact>
+    Public Sub TestMailGoesToTheOwnAddressForTheCurrentRowOnlyWhenItIsMarked()
+        Dim form = Wizard(Workbook("EMail;Vorname", "eva@example.org;Eva", "max@example.org;Max"), "Angebot %%Vorname%%", "Hallo %%Vorname%%", 4)
+        form.dgvRecipients.CurrentCell = form.dgvRecipients.Rows(1).Cells(form.dgvRecipients.Columns("EMail").Index)
+        AddIn.ClearOutbox()
+        [Call](form, "btnTestEmail_Click", form.btnTestEmail, EventArgs.Empty)
+
+        Dim mail = AddIn.SentMails().Single()
+        Assert.Equal("anwender@localhost", mail("To"))
+        Assert.Equal(Serienmail.My.Resources.clsSendEmailStrings.TestEmail & " max@example.org: Angebot Max", mail("Subject"))
+        Assert.Contains("Hallo Max", mail.Body)
+        AddIn.ClearOutbox()
+        [Call](form, "btnExcludeAll_Click", form.btnExcludeAll, EventArgs.Empty)
+        [Call](form, "btnTestEmail_Click", form.btnTestEmail, EventArgs.Empty)   ' refused with a message
+        form.Close()
+        Assert.Empty(AddIn.SentMails())
+    End Sub
+
+    <Fact>
+    Public Sub RecipientsAreChosenByButtonsByTheRowsHiddenInExcelAndByTheSelection()
+        Dim book = Workbook("EMail", "eva@example.org", "kaputt", "max@example.org", "lea@example.org")
+        Using wb As New XLWorkbook(book)
+            wb.Worksheet(1).Row(4).Hide()   ' max
+            wb.Save()
+        End Using
+        Dim form = Wizard(book, "Hallo", "Text", 4)
+        Dim click = Sub(button As Button) [Call](form, button.Name & "_Click", button, EventArgs.Empty)
+
+        click(form.btnExcludeAll)
+        Assert.Equal({"0", "0", "0", "0"}, Column(form, "SendEmail"))
+        Assert.Equal("0", form.tboSelected2.Text)
+        click(form.btnSelectAll)
+        Assert.Equal({"-1", "0", "-1", "-1"}, Column(form, "SendEmail"))
+        Assert.Equal("3", form.tboSelected2.Text)
+        click(form.btnExcelFilter)
+        Assert.Equal({"-1", "0", "0", "-1"}, Column(form, "SendEmail"))
+        Assert.Equal("2", form.tboSelected2.Text)
+        form.cboSelection.SelectedIndex = 1   ' marked records
+        Assert.Equal({"eva@example.org", "lea@example.org"}, form.dgvRecipients.Rows.Cast(Of DataGridViewRow)().Select(Function(r) r.Cells("EMail").Value.ToString()))
+        form.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ReadWorkbookStandsInTheRecentListUntilItsEntryIsDeleted()
+        Dim book = Workbook("EMail", "eva@example.org")
+        Wizard(book, "Hallo", "Text", 1).Close()
+        Assert.Equal(book, New clsRegistry().GetRegistryValue("Datenquelle1"))
+
+        Using form As New frmSerienmail With {.Mail = AddIn.ComposeMail("Hallo", "Text")}
+            form.Show()
+            Assert.Equal(book, form.lboMRU.Items(0))
+            form.lboMRU.SelectedIndex = 0
+            Assert.Equal(book, form.tboWorkbook.Text)
+            [Call](form, "btnDeleteRegistryKey_Click", form.btnDeleteRegistryKey, EventArgs.Empty)
+
+            Assert.DoesNotContain(book, form.lboMRU.Items.Cast(Of String)())
+            Dim registry As New clsRegistry
+            Assert.DoesNotContain(book, registry.GetRegistryValues().Select(Function(name) registry.GetRegistryValue(name)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MergeSettingsSavedOnTheMailComeBackInTheNextWizard()
+        Dim book = Workbook("EMail;Anrede", "eva@example.org;Frau")
+        Using wb As New XLWorkbook(book)
+            wb.DefinedNames.Add("Empfaenger", "Kunden!$A$1:$B$2")
+            wb.Save()
+        End Using
+        Dim first = Wizard(book, "Hallo", "Guten Tag %%Anrede%%", 1)
+        Dim mail = first.Mail
+        first.tc_table.SelectedIndex = 1
+        first.lboNamedRanges.SelectedItem = "Empfaenger"
+        For i = 1 To 4
+            [Call](first, "b_next_Click", first.b_next, EventArgs.Empty)
+        Next
+        first.chkSaveEmailAsDraft.Checked = True
+        [Call](first, "b_finish_Click", first.b_finish, EventArgs.Empty)   ' the question is closed, not answered No
+        first.Close()
+
+        Assert.True(mail.Saved)
+        ' Every placeholder starts optional (IsMandatory False), so Anrede is stored as optional.
+        Assert.Equal({book, "Empfaenger", "Anrede"}, {"SerienmailWorkbook", "SerienmailDatasource", "SerienmailOptionalPlaceholders"}.Select(Function(name) CStr(mail.UserProperties(name).Value)))
+        ' Not the last workbook of the settings: the mail's own.
+        Serienmail.My.MySettings.Default.Workbook = ""
+        Using second As New frmSerienmail With {.Mail = mail}
+            second.Show()
+            Assert.Equal(book, second.tboWorkbook.Text)
+            [Call](second, "b_next_Click", second.b_next, EventArgs.Empty)
+            Assert.Equal(1, second.tc_table.SelectedIndex)
+            Assert.Equal("Empfaenger", second.lboNamedRanges.SelectedItem)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("Vorname", 1, True)>
     <InlineData("Fehlt", 1, False)>
