@@ -43,6 +43,15 @@ Public Module AddIn
         AddHandler form.FormClosed, Sub() timer.Dispose()
     End Sub
 
+    ''' <summary>Waits, handling window messages, until done or the seconds have passed.</summary>
+    Public Sub WaitUntil(done As Func(Of Boolean), Optional seconds As Integer = 60)
+        Dim until = Now.AddSeconds(seconds)
+        Do Until done() OrElse Now > until
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
     ''' <summary>A new mail in an active compose window, as the host's compose window makes it.</summary>
     Public Function ComposeMail(subject As String, body As String) As Outlook.MailItem
         Dim mail As Outlook.MailItem = App.CreateItem(Outlook.OlItemType.olMailItem)

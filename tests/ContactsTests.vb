@@ -81,11 +81,7 @@ Public Class ContactsTests
 
     <Fact>
     Public Sub DemoVersionExportsAtMostTenContacts()
-        Dim until = Now.AddSeconds(60)
-        Do While Serienmail.pLicenseState = 0 AndAlso Now < until   ' set by the licence check started at Startup
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
+        AddIn.WaitUntil(Function() Serienmail.pLicenseState <> 0)   ' set by the licence check started at Startup
         Using form = OpenForm(Enumerable.Range(1, 12).Select(Function(i) New Outlook.ContactItem With {.LastName = "K" & i, .Email1Address = i & "@localhost"}).ToArray())
             Assert.EndsWith(" - Demo-Version (max. 10 Datensätze)", form.Text)
             Assert.True(form.rdbSelected.Checked)

@@ -49,10 +49,7 @@ Public Class InfoTests
 
         AddIn.Ribbon.LoadTeamViewer(Nothing)
 
-        Dim waited = Stopwatch.StartNew()
-        Do Until File.Exists(opened) OrElse waited.ElapsedMilliseconds > 10000
-            Threading.Thread.Sleep(100)
-        Loop
+        AddIn.WaitUntil(Function() File.Exists(opened), 10)
         Assert.Equal("https://get.teamviewer.com/zalraren", File.ReadAllText(opened).Trim())
     End Sub
 

@@ -19,11 +19,7 @@ Public Class LicenseTests
 
     <Fact>
     Public Sub StartLeavesTheDemoVersion()
-        Dim until = Now.AddSeconds(60)
-        Do While pLicenseState = 0 AndAlso Now < until   ' set by the asynchronous check started at Startup
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        Loop
+        AddIn.WaitUntil(Function() pLicenseState <> 0)   ' set by the asynchronous check started at Startup
         Assert.Contains(pLicenseState, {enLicenseState.Demo, enLicenseState.NotValid})
     End Sub
 
@@ -86,11 +82,7 @@ Public Class LicenseTests
         Dim state = pLicenseState
         Using form As New frmCheckAzureFunction With {.Email = "anwender@localhost"}
             form.Show()
-            Dim until = Now.AddSeconds(60)
-            Do While form.tboErgebnis.Text = "" AndAlso Now < until   ' the check runs asynchronously
-                Application.DoEvents()
-                Threading.Thread.Sleep(50)
-            Loop
+            AddIn.WaitUntil(Function() form.tboErgebnis.Text <> "")   ' the check runs asynchronously
             Assert.NotEmpty(form.tboErgebnis.Text)
             Assert.Equal(state, pLicenseState)
             Assert.NotEqual(enLicenseState.Valid, pLicenseState)

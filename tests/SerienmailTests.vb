@@ -1,5 +1,4 @@
 Imports System.Reflection
-Imports System.Threading
 Imports ClosedXML.Excel
 Imports Serienmail
 
@@ -39,11 +38,16 @@ Public Class SerienmailTests
         form.tboWorkbook.Text = file
         AddIn.CloseMessageBoxesWhileOpen(form)
         For i = 1 To nexts
-            [Call](form, "b_next_Click", form.b_next, EventArgs.Empty)
+            Click(form, form.b_next)
         Next
         Assert.Equal(If(pageReached > 0, pageReached, nexts + 1), GetType(frmSerienmail).GetField("_PageNumber", Flags).GetValue(form))
         Return form
     End Function
+
+    ''' <summary>A click on the button, through the form's handler named after it.</summary>
+    Private Shared Sub Click(form As frmSerienmail, button As Button)
+        [Call](form, button.Name & "_Click", button, EventArgs.Empty)
+    End Sub
 
     Private Shared Function [Call](target As Object, name As String, ParamArray args As Object()) As Object
         Return GetType(frmSerienmail).GetMethod(name, Flags).Invoke(target, args)
@@ -90,15 +94,15 @@ Public Class SerienmailTests
         Dim form = Wizard(Workbook("EMail;Vorname", "eva@example.org;Eva", "max@example.org;Max"), "Angebot %%Vorname%%", "Hallo %%Vorname%%", 4)
         form.dgvRecipients.CurrentCell = form.dgvRecipients.Rows(1).Cells(form.dgvRecipients.Columns("EMail").Index)
         AddIn.ClearOutbox()
-        [Call](form, "btnTestEmail_Click", form.btnTestEmail, EventArgs.Empty)
+        Click(form, form.btnTestEmail)
 
         Dim mail = AddIn.SentMails().Single()
         Assert.Equal("anwender@localhost", mail("To"))
         Assert.Equal(Serienmail.My.Resources.clsSendEmailStrings.TestEmail & " max@example.org: Angebot Max", mail("Subject"))
         Assert.Contains("Hallo Max", mail.Body)
         AddIn.ClearOutbox()
-        [Call](form, "btnExcludeAll_Click", form.btnExcludeAll, EventArgs.Empty)
-        [Call](form, "btnTestEmail_Click", form.btnTestEmail, EventArgs.Empty)   ' refused with a message
+        Click(form, form.btnExcludeAll)
+        Click(form, form.btnTestEmail)   ' refused with a message
         form.Close()
         Assert.Empty(AddIn.SentMails())
     End Sub
@@ -111,15 +115,14 @@ Public Class SerienmailTests
             wb.Save()
         End Using
         Dim form = Wizard(book, "Hallo", "Text", 4)
-        Dim click = Sub(button As Button) [Call](form, button.Name & "_Click", button, EventArgs.Empty)
 
-        click(form.btnExcludeAll)
+        Click(form, form.btnExcludeAll)
         Assert.Equal({"0", "0", "0", "0"}, Column(form, "SendEmail"))
         Assert.Equal("0", form.tboSelected2.Text)
-        click(form.btnSelectAll)
+        Click(form, form.btnSelectAll)
         Assert.Equal({"-1", "0", "-1", "-1"}, Column(form, "SendEmail"))
         Assert.Equal("3", form.tboSelected2.Text)
-        click(form.btnExcelFilter)
+        Click(form, form.btnExcelFilter)
         Assert.Equal({"-1", "0", "0", "-1"}, Column(form, "SendEmail"))
         Assert.Equal("2", form.tboSelected2.Text)
         form.cboSelection.SelectedIndex = 1   ' marked records
@@ -131,17 +134,17 @@ Public Class SerienmailTests
     Public Sub ReadWorkbookStandsInTheRecentListUntilItsEntryIsDeleted()
         Dim book = Workbook("EMail", "eva@example.org")
         Wizard(book, "Hallo", "Text", 1).Close()
-        Assert.Equal(book, New clsRegistry().GetRegistryValue("Datenquelle1"))
+        Dim registry As New clsRegistry
+        Assert.Equal(book, registry.GetRegistryValue("Datenquelle1"))
 
         Using form As New frmSerienmail With {.Mail = AddIn.ComposeMail("Hallo", "Text")}
             form.Show()
             Assert.Equal(book, form.lboMRU.Items(0))
             form.lboMRU.SelectedIndex = 0
             Assert.Equal(book, form.tboWorkbook.Text)
-            [Call](form, "btnDeleteRegistryKey_Click", form.btnDeleteRegistryKey, EventArgs.Empty)
+            Click(form, form.btnDeleteRegistryKey)
 
             Assert.DoesNotContain(book, form.lboMRU.Items.Cast(Of String)())
-            Dim registry As New clsRegistry
             Assert.DoesNotContain(book, registry.GetRegistryValues().Select(Function(name) registry.GetRegistryValue(name)))
         End Using
     End Sub
@@ -158,10 +161,10 @@ Public Class SerienmailTests
         first.tc_table.SelectedIndex = 1
         first.lboNamedRanges.SelectedItem = "Empfaenger"
         For i = 1 To 4
-            [Call](first, "b_next_Click", first.b_next, EventArgs.Empty)
+            Click(first, first.b_next)
         Next
         first.chkSaveEmailAsDraft.Checked = True
-        [Call](first, "b_finish_Click", first.b_finish, EventArgs.Empty)   ' the question is closed, not answered No
+        Click(first, first.b_finish)   ' the question is closed, not answered No
         first.Close()
 
         Assert.True(mail.Saved)
@@ -172,7 +175,7 @@ Public Class SerienmailTests
         Using second As New frmSerienmail With {.Mail = mail}
             second.Show()
             Assert.Equal(book, second.tboWorkbook.Text)
-            [Call](second, "b_next_Click", second.b_next, EventArgs.Empty)
+            Click(second, second.b_next)
             Assert.Equal(1, second.tc_table.SelectedIndex)
             Assert.Equal("Empfaenger", second.lboNamedRanges.SelectedItem)
         End Using
@@ -257,7 +260,7 @@ Public Class SerienmailTests
     Public Sub DemoVersionReadsAtMostTenRows()
         ' The start checks the licence asynchronously; the licence server can't be reached, so the
         ' state becomes one the wizard treats as demo.
-        SpinWait.SpinUntil(Function() pLicenseState <> 0, 30000)
+        AddIn.WaitUntil(Function() pLicenseState <> 0, 30)
         Dim rows = Enumerable.Range(1, 12).Select(Function(i) "p" & i & "@example.org").Prepend("EMail").ToArray()
         Dim form = Wizard(Workbook(rows), "Hallo", "Text", 2)
         form.Close()
