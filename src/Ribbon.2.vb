@@ -513,6 +513,7 @@ Public Class Ribbon
 
         Dim frmExportContacts As New frmExportContacts
         frmExportContacts.ShowDialog()
+        frmExportContacts.Dispose()
 
     End Sub
 
