@@ -544,8 +544,9 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 	''' Openn Form for exporting contacts
 	''' </summary>
 	Public Sub OpenFormExportContacts()
-		Dim frmExportContacts As New frmExportContacts
-		frmExportContacts.ShowDialog()
+		Using frmExportContacts As New frmExportContacts
+			frmExportContacts.ShowDialog()
+		End Using
 	End Sub
 
 	''' <summary>
