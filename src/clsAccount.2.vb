@@ -83,6 +83,7 @@ Public Class clsAccount
     Public Sub New(SmtpAddress As String, AccountType As Microsoft.Office.Interop.Outlook.OlAccountType, DisplayName As String, CurrentUser As String, ExchangeMailboxServerName As String, ExchangeMailboxServerVersion As String, DeliveryStoreName As String)
         ' Konstruktor
         _SmtpAddress = SmtpAddress
+        _AccountType = AccountType
         _AccountTypeAsString = clsFunctions.AccountTypeToString(AccountType)
         _DisplayName = DisplayName
         _CurrentUser = CurrentUser
