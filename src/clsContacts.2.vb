@@ -178,6 +178,9 @@ Public Class clsContacts
         ' _Counter is the next free row of Values and, at the end, the number of exported
         ' contacts.
         _Counter = 0
+        _NotExportedContactsCount = 0
+        _DistributionListsCount = 0
+        _DistributionLists = Nothing
 
         'Account festlegen
         If Not String.IsNullOrEmpty(_FolderEntryID) Then
@@ -276,6 +279,8 @@ Public Class clsContacts
         Dim _Explorer As Outlook.Explorer
         Dim MessageNoContactExplorer As String = My.Resources.clsContactsStrings.MessageNoContactExplorer
         Dim MessageNoSelection As String = My.Resources.clsContactsStrings.MessageNoSelection
+        _Counter = 0
+        _ErrorMessage = Nothing
         Try
 
             _Explorer = _olApp.ActiveExplorer
@@ -457,7 +462,7 @@ Public Class clsContacts
         If _Gender <> enGender.Unknown Then
 
             'Professor etc.
-            If _GreetingCompletion = enGreetingCompletion.WithoutCompletion AndAlso Not String.IsNullOrEmpty(Title) Then
+            If _GreetingCompletion = enGreetingCompletion.WithLastName AndAlso Not String.IsNullOrEmpty(Title) Then
                 If Title.IndexOf("Prof") >= 0 Then
                     _Professor = "Professor" & Space(1)
                 ElseIf Title.IndexOf("Dr.") >= 0 Then

@@ -188,6 +188,9 @@ Public Class clsContacts
     Dim strFilter As String = Nothing
     ' Rows are written from index 0 on every folder read.
     _Counter = 0
+    _NotExportedContactsCount = 0
+    _DistributionListsCount = 0
+    _DistributionLists = Nothing
     If Not String.IsNullOrEmpty(_FolderEntryID) Then
       Try
         ' Any Outlook error here, such as an unknown entry ID or an item that is not a Folder,
@@ -256,6 +259,8 @@ Public Class clsContacts
     Dim olExplorer As Explorer = Nothing
     Dim strMessageNoContactExplorer As String = My.Resources.clsContactsStrings.MessageNoContactExplorer
     Dim strMessageNoSelection As String = My.Resources.clsContactsStrings.MessageNoSelection
+    _Counter = 0
+    _ErrorMessage = Nothing
 
     Try
       ' With no active explorer, the next line throws and the Catch reports the exception
