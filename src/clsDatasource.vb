@@ -149,7 +149,7 @@ Public Class clsDatasource
     Dim strSQL As New StringBuilder
 
     ' Exceldatei
-    If _Datasource.Length > 0 Then
+    If Not String.IsNullOrEmpty(_Datasource) Then
       strSQL.Append(_cSelect)
       If MaxRecords > 0 Then
         strSQL.Append(_cTop & MaxRecords.ToString)
