@@ -9,8 +9,7 @@ Public Class clsCommands
 
 #Region "Methoden"
     ''' <summary>
-    ''' Beendet Excel-Instanzen, die ohne Fenster weiterlaufen (z.B. nach clsExcel.CloseWorkbook,
-    ''' das die Mappe schließt, Excel aber nicht beendet).
+    ''' Beendet Excel-Instanzen, die ohne Fenster weiterlaufen.
     ''' </summary>
     Public Sub KillExcelDean()
         For Each prc As Process In Process.GetProcessesByName(_cExcelProcessName)

@@ -157,9 +157,9 @@ Public Class clsExcel
           ' A1, and a fully empty row or column ends the block.
           _rng = _wsh.Range("A1").CurrentRegion
           Return True
+        Else
+          _ErrorMessage = _cErrorMissingWorksheet.Replace(_cPlaceholder, _WorksheetName)
         End If
-      Else
-        _ErrorMessage = _cErrorMissingWorksheet.Replace(_cPlaceholder, _WorksheetName)
       End If
     Else
       _ErrorMessage = _cErrorNoWorksheetName
@@ -180,9 +180,9 @@ Public Class clsExcel
           Catch ex As Exception
             _ErrorMessage = _cErrorNoRangeFromNameOfCells.Replace(_cPlaceholder, _NameOfCells)
           End Try
+        Else
+          _ErrorMessage = _cErrorMissingNameOfCells.Replace(_cPlaceholder, _NameOfCells)
         End If
-      Else
-        _ErrorMessage = _cErrorMissingNameOfCells.Replace(_cPlaceholder, _NameOfCells)
       End If
     Else
       _ErrorMessage = _cErrorNoNameOfCells
@@ -214,6 +214,11 @@ Public Class clsExcel
     If Not _wb Is Nothing Then
       ' False closes without saving and without a prompt.
       _wb.Close(False)
+      _wb = Nothing
+    End If
+    If Not _exc Is Nothing Then
+      _exc.Quit()
+      _exc = Nothing
     End If
   End Sub
 #End Region

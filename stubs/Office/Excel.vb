@@ -47,6 +47,13 @@ Namespace Microsoft.Office.Interop.Excel
                 Next
             End Set
         End Property
+
+        ''' <summary>Ends this Excel: its open workbooks are closed without saving.</summary>
+        Public Sub Quit()
+            For Each wb In Workbooks.Items.ToList()
+                wb.Close(False)
+            Next
+        End Sub
     End Class
 
     Public Class Workbooks
