@@ -87,9 +87,9 @@ Public Class clsExportExcel
 
     Public Sub FormatCaptionsBold()
         If Not _excWsh Is Nothing Then
-            ' With only A1 used, End(xlToRight) would run to the last column of the sheet, so only
+            ' With B1 empty, End(xlToRight) would run to the last column of the sheet, so only
             ' A1 is bolded then. Otherwise bolding stops at the first empty header cell.
-            If _excWsh.UsedRange.Cells.Count > 1 Then
+            If _excWsh.Range(_cFirstCell).Offset(0, 1).Value IsNot Nothing Then
                 _excWsh.Range(_excWsh.Range(_cFirstCell), _excWsh.Range(_cFirstCell).End(Excel.XlDirection.xlToRight)).Font.Bold = True
             Else
                 _excWsh.Range(_cFirstCell).Font.Bold = True

@@ -286,6 +286,11 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        Public Function Offset(Optional RowOffset As Object = Nothing, Optional ColumnOffset As Object = Nothing) As Range
+            Return New Range(XL.Worksheet.Range(XL.RangeAddress.FirstAddress.RowNumber + CInt(RowOffset), XL.RangeAddress.FirstAddress.ColumnNumber + CInt(ColumnOffset),
+                XL.RangeAddress.LastAddress.RowNumber + CInt(RowOffset), XL.RangeAddress.LastAddress.ColumnNumber + CInt(ColumnOffset)))
+        End Function
+
         Public Function Resize(Optional RowSize As Object = Nothing, Optional ColumnSize As Object = Nothing) As Range
             Dim a = XL.RangeAddress.FirstAddress
             Return New Range(XL.Worksheet.Range(a.RowNumber, a.ColumnNumber,
