@@ -373,7 +373,7 @@ Public Class clsFunctions
         ' ***** Dateinamenerweiterung ermitteln
         FileExtension = GetExtensionFromFilename(Filename)
 
-        Select Case FileExtension
+        Select Case LCase(FileExtension)
             Case "xls"
                 GetWorkbookFileFormat = enWorkbookFileFormat.Xls
             Case "xlsb"
@@ -418,7 +418,7 @@ Public Class clsFunctions
         Dim mcEmailAddress As MatchCollection
 
         ' ***** RegEx auf eine Emailadressensuche aus Text setzen
-        regexExtractEmailAddress = "[a-zA-Zäüöß0-9.!#$%&'*+\/=?^_`{|}~-]+@[a-zA-Zäüöß0-9](?:[a-zA-Zäüöß0-9-]{0,61}[a-zA-Zäüöß0-9])?(?:\.[a-zA-Zäüöß0-9](?:[a-zA-Zäüöß0-9-]{0,61}[a-zA-Zäüöß0-9])?)"
+        regexExtractEmailAddress = "[a-zA-Zäüöß0-9.!#$%&'*+\/=?^_`{|}~-]+@[a-zA-Zäüöß0-9](?:[a-zA-Zäüöß0-9-]{0,61}[a-zA-Zäüöß0-9])?(?:\.[a-zA-Zäüöß0-9](?:[a-zA-Zäüöß0-9-]{0,61}[a-zA-Zäüöß0-9])?)*"
         mcEmailAddress = Regex.Matches(Expression, regexExtractEmailAddress, RegexOptions.IgnoreCase)
 
         ' Only the first match is used; any further addresses in the text are ignored.
