@@ -47,7 +47,7 @@ Public Class clsMru
     Public Sub AddEntry()
         Dim CurrentEntry As String = Nothing
         Dim CurrentNewValue As String = Nothing
-        Dim dicKeydic As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer)
+        Dim dicKeydic As Dictionary(Of String, Integer) = New Dictionary(Of String, Integer)(StringComparer.CurrentCultureIgnoreCase)
 
         CurrentNewValue = _KeyValue
 
