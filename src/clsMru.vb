@@ -55,7 +55,7 @@ Public Class clsMru
         Dim _StoredValue As String
         Dim _NewValue As String
         Dim _NewKeyNummber As Integer
-        Dim _Collection As New Dictionary(Of String, Integer)
+        Dim _Collection As New Dictionary(Of String, Integer)(StringComparer.CurrentCultureIgnoreCase)
 
 
         _NewValue = _KeyValue
