@@ -38,10 +38,11 @@ Public Class clsProtocolFile
     _ErrorMessage = Nothing
     Try
       'Datei erzeugen und schließen
-      Dim srwProtocolFile As New System.IO.StreamWriter(_Filename)
-      srwProtocolFile.Write(_FileContents)
-      srwProtocolFile.Flush()
-      srwProtocolFile.Close()
+      Using srwProtocolFile As New System.IO.StreamWriter(_Filename)
+        srwProtocolFile.Write(_FileContents)
+        srwProtocolFile.Flush()
+        srwProtocolFile.Close()
+      End Using
 
     Catch ex As Exception
       WriteProtocolFile = False
