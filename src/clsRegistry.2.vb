@@ -25,10 +25,9 @@ Public Class clsRegistry
     ''' </summary>
     Public Function GetRegistryValue(key As String) As String
         Dim strValue As String = String.Empty
+        Dim rkKey As RegistryKey = Nothing
 
         Try
-            Dim rkKey As RegistryKey
-
             rkKey = Registry.CurrentUser.OpenSubKey(_SubKey)
             If rkKey IsNot Nothing Then
                 ' A missing value makes ToString throw, and the empty catch turns that into
@@ -41,10 +40,10 @@ Public Class clsRegistry
                 strValue = String.Empty
             End If
 
-            If rkKey IsNot Nothing Then rkKey.Close()
-
         Catch ex As Exception
 
+        Finally
+            If rkKey IsNot Nothing Then rkKey.Close()
         End Try
         Return strValue
     End Function
@@ -74,16 +73,16 @@ Public Class clsRegistry
     ''' Returns True even when the key or value is absent or deletion fails.
     ''' </summary>
     Public Function DeleteRegistryValue(key As String) As Boolean
+        Dim rkKey As RegistryKey = Nothing
         Try
-            Dim rkKey As RegistryKey
-
             rkKey = Registry.CurrentUser.OpenSubKey(_SubKey, True)
             If rkKey IsNot Nothing Then
                 rkKey.DeleteValue(key)
-                rkKey.Close()
             End If
         Catch ex As Exception
 
+        Finally
+            If rkKey IsNot Nothing Then rkKey.Close()
         End Try
         Return True
     End Function
@@ -96,15 +95,10 @@ Public Class clsRegistry
         Dim regKey As RegistryKey = Nothing
         Try
             regKey = Registry.CurrentUser.OpenSubKey(_SubKey, True)
-            ' Parent keys must exist before a child can be created, so they are made top-down.
+            ' Missing parent keys are created together with the key itself.
             If regKey Is Nothing Then
 
-                Dim regKeySoftware As RegistryKey = Registry.CurrentUser.OpenSubKey("Software", True)
-                Dim regKeyITService As RegistryKey = Registry.CurrentUser.OpenSubKey("Software/Fernwerk", True)
-                If regKeyITService Is Nothing Then
-                    regKeyITService = regKeySoftware.CreateSubKey("Fernwerk")
-                End If
-                regKey = regKeyITService.CreateSubKey("Serienmail")
+                regKey = Registry.CurrentUser.CreateSubKey(_SubKey)
 
             End If
             regKey.SetValue(keyName, keyValue)
@@ -119,6 +113,8 @@ Public Class clsRegistry
             Throw New Exception
         Catch ex As Exception
             Throw New Exception
+        Finally
+            If regKey IsNot Nothing Then regKey.Close()
         End Try
         Return created
     End Function
