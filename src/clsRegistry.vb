@@ -30,7 +30,7 @@ Public Class clsRegistry
     ''' makes ToString throw) or a read error all yield the empty string set at the start.
     ''' </summary>
     Public Function GetRegistryValue(key As String) As String
-        Dim regkey As RegistryKey
+        Dim regkey As RegistryKey = Nothing
         Dim retKeyValue As String = String.Empty
         Try
             regkey = Registry.CurrentUser.OpenSubKey(_SubKey)
@@ -42,10 +42,11 @@ Public Class clsRegistry
             Else
                 retKeyValue = String.Empty
             End If
+        Catch ex As Exception
+        Finally
             If regkey IsNot Nothing Then
                 regkey.Close()
             End If
-        Catch ex As Exception
         End Try
         Return retKeyValue
     End Function
@@ -76,15 +77,18 @@ Public Class clsRegistry
     ''' when the subkey or value does not exist, so the result says nothing about success.
     ''' </summary>
     Public Function DeleteRegistryValue(key As String) As Boolean
-        Dim regkey As RegistryKey
+        Dim regkey As RegistryKey = Nothing
 
         Try
             regkey = Registry.CurrentUser.OpenSubKey(_SubKey, True)
             If regkey IsNot Nothing Then
                 regkey.DeleteValue(key)
-                regkey.Close()
             End If
         Catch ex As Exception
+        Finally
+            If regkey IsNot Nothing Then
+                regkey.Close()
+            End If
         End Try
         Return True
     End Function
@@ -96,21 +100,14 @@ Public Class clsRegistry
     ''' </summary>
     Public Function CreateRegistryKey(keyName As String, keyValue As String) As Boolean
         Dim regkey As RegistryKey = Nothing
-        Dim regKeySoftware As RegistryKey
-        Dim regKeyCompany As RegistryKey
         Dim returnvalue As Boolean = False
 
         Try
             regkey = Registry.CurrentUser.OpenSubKey(_SubKey, True)
             If regkey Is Nothing Then
-                regKeySoftware = Registry.CurrentUser.OpenSubKey("Software", True)
-                regKeyCompany = Registry.CurrentUser.OpenSubKey("Software/ZalraRen", True)
-                If regKeyCompany Is Nothing Then
-                    regKeyCompany = regKeySoftware.CreateSubKey("ZalraRen")
-                End If
                 ' CreateSubKey opens the key if it already exists, so this step works whether or
-                ' not the Serienmail key was present under its parent.
-                regkey = regKeyCompany.CreateSubKey("Serienmail")
+                ' not the key or any of its parents was present.
+                regkey = Registry.CurrentUser.CreateSubKey(_SubKey)
             End If
             regkey.SetValue(keyName, keyValue)
             returnvalue = True
@@ -124,6 +121,10 @@ Public Class clsRegistry
             Throw New Exception
         Catch ex As Exception
             Throw New Exception
+        Finally
+            If regkey IsNot Nothing Then
+                regkey.Close()
+            End If
         End Try
         Return returnvalue
     End Function
