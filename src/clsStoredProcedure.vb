@@ -62,6 +62,7 @@ Public Class clsStoredProcedure
     End Property
 
     Private Sub BuildCommand()
+        If _cnn IsNot Nothing Then _cnn.Close()
         _cnn = New SqlConnection(_ConnectionString)
         Try
             _cnn.Open()
