@@ -175,12 +175,15 @@ Public Class frmExportContacts
 
                 If .GetContacts() Then
                     WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberAllContacts, .ContactsCount))
-                    Console.WriteLine(My.Resources.frmExportContactsStrings.NumberFoundContacts, .FoundContactsCount)
+                    WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberFoundContacts, .FoundContactsCount))
                     If .FoundContactsCount > 0 Then
-                        ExportDataToExcel(Data, .Values, .FoundContactsCount)
-                        WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
-                        WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
-                        WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberDistributionLists, .DistributionListsCount))
+                        If ExportDataToExcel(Data, .Values, .FoundContactsCount) Then
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberDistributionLists, .DistributionListsCount))
+                        Else
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.MessageError, _Message))
+                        End If
                     Else
                         WriteMessage(My.Resources.frmExportContactsStrings.MessageNoContacts)
                     End If
@@ -210,9 +213,12 @@ Public Class frmExportContacts
                 If .GetSelectedContacts() Then
                     WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberSelectedContacts, .FoundContactsCount))
                     If .FoundContactsCount > 0 Then
-                        ExportDataToExcel(Data, .Values, .FoundContactsCount)
-                        WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
-                        WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
+                        If ExportDataToExcel(Data, .Values, .FoundContactsCount) Then
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
+                        Else
+                            WriteMessage(String.Format(My.Resources.frmExportContactsStrings.MessageError, _Message))
+                        End If
                     Else
                         WriteMessage(My.Resources.frmExportContactsStrings.MessageNoContacts)
                     End If
@@ -311,8 +317,8 @@ Public Class frmExportContacts
         Dim blank As String = _cBlank
         Dim sFemale As String = blank & My.Resources.frmExportContactsStrings.FemaleStandardLastName
         Dim sMale As String = blank & My.Resources.frmExportContactsStrings.MaleStandardLastName
-        Dim fFemale As String = My.Resources.frmExportContactsStrings.FemaleStandardFirstName
-        Dim fMale As String = My.Resources.frmExportContactsStrings.MaleStandardFirstName
+        Dim fFemale As String = blank & My.Resources.frmExportContactsStrings.FemaleStandardFirstName
+        Dim fMale As String = blank & My.Resources.frmExportContactsStrings.MaleStandardFirstName
 
         strBuilder.AppendLine(im)
         If rdbWithLastName.Checked Then
@@ -324,9 +330,9 @@ Public Class frmExportContacts
             strBuilder.AppendLine(lblGreetingMale.Text & ": " & tboGreetingMale.Text.Trim() & fMale & cboPunctuationMark.Text)
             strBuilder.AppendLine(lblGreetingCommon.Text & ": " & tboGreetingCommon.Text.Trim() & cboPunctuationMark.Text)
         Else
-            strBuilder.AppendLine(lblGreetingFemale.Text & tboGreetingFemale.Text.Trim() & cboPunctuationMark.Text)
-            strBuilder.AppendLine(lblGreetingMale.Text & tboGreetingMale.Text.Trim() & cboPunctuationMark.Text)
-            strBuilder.AppendLine(lblGreetingCommon.Text & tboGreetingCommon.Text.Trim() & cboPunctuationMark.Text)
+            strBuilder.AppendLine(lblGreetingFemale.Text & ": " & tboGreetingFemale.Text.Trim() & cboPunctuationMark.Text)
+            strBuilder.AppendLine(lblGreetingMale.Text & ": " & tboGreetingMale.Text.Trim() & cboPunctuationMark.Text)
+            strBuilder.AppendLine(lblGreetingCommon.Text & ": " & tboGreetingCommon.Text.Trim() & cboPunctuationMark.Text)
         End If
 
         tboMessage.Text = strBuilder.ToString
