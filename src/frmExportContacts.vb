@@ -252,15 +252,18 @@ Public Class frmExportContacts
                 If .GetContacts() Then
 
                     Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberAllContacts, .ContactsCount))
-                    Console.WriteLine(My.Resources.frmExportContactsStrings.NumberFoundContacts, .FoundContactsCount)
+                    Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberFoundContacts, .FoundContactsCount))
 
                     If .FoundContactsCount > 0 Then
 
                         ' The found count, not the folder's total count, bounds the rows written.
-                        Call ExportDataToExcel(arrCaptions, .Values, .FoundContactsCount)
-                        Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
-                        Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
-                        Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberDistributionLists, .DistributionListsCount))
+                        If ExportDataToExcel(arrCaptions, .Values, .FoundContactsCount) Then
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberDistributionLists, .DistributionListsCount))
+                        Else
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.MessageError, _Message))
+                        End If
 
                     Else
 
@@ -308,9 +311,12 @@ Public Class frmExportContacts
 
                     If .FoundContactsCount > 0 Then
 
-                        Call ExportDataToExcel(arrCaptions, .Values, .FoundContactsCount)
-                        Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
-                        Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
+                        If ExportDataToExcel(arrCaptions, .Values, .FoundContactsCount) Then
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberExportedContacts, .ExportedContactsCount))
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.NumberNotExportedContacts, .NotExportedContactsCount))
+                        Else
+                            Call WriteMessage(String.Format(My.Resources.frmExportContactsStrings.MessageError, _Message))
+                        End If
 
                     Else
 

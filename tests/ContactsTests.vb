@@ -53,7 +53,7 @@ Public Class ContactsTests
             Assert.Equal({"Anrede", "Titel", "Vorname", "Nachname", "Namenszusatz", "Firma", "Straße", "PLZ", "Ort", "Land", "E-Mail", "Anredeformel", "Telefon", "Kategorien"}, rows(0))
             Assert.Equal({"Anna Dr. anna@localhost Sehr geehrte Frau Dr. Berger,", "Bernd Prof. bernd@localhost Sehr geehrter Herr Professor Schulz,", "Chris  chris@localhost "},
                          rows.Skip(1).Select(Function(r) String.Join(" ", r(2), r(1), r(10), r(11))))
-            Assert.Equal(String.Join(Environment.NewLine, String.Format(Strings.NumberAllContacts, 5), String.Format(Strings.NumberExportedContacts, 3),
+            Assert.Equal(String.Join(Environment.NewLine, String.Format(Strings.NumberAllContacts, 5), String.Format(Strings.NumberFoundContacts, 5), String.Format(Strings.NumberExportedContacts, 3),
                          String.Format(Strings.NumberNotExportedContacts, 1), String.Format(Strings.NumberDistributionLists, 1)), form.tboMessage.Text)
         End Using
     End Sub
