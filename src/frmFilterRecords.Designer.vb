@@ -128,6 +128,7 @@ Partial Class frmFilterRecords
         'btnCancel
         '
         resources.ApplyResources(Me.btnCancel, "btnCancel")
+        Me.btnCancel.CausesValidation = False
         Me.btnCancel.Name = "btnCancel"
         Me.btnCancel.UseVisualStyleBackColor = True
         '
