@@ -55,6 +55,11 @@ Public Class frmInsertPlaceholder
   Private _NamedRanges As List(Of String)
 
   ''' <summary>
+  ''' Holds the named ranges tab page while it is taken out of tc_table
+  ''' </summary>
+  Private _TabPageNamedRanges As TabPage
+
+  ''' <summary>
   ''' Saves the recipients read from the selected datasource
   ''' </summary>
   Private _dtRecipients As DataTable
@@ -370,6 +375,7 @@ Public Class frmInsertPlaceholder
       Me.b_next.Enabled = True
       Me.b_previous.Enabled = False
       Me.btnInsert.Enabled = False
+      Me.b_cancel.Text = _ButtonCancelText
     ElseIf _PageNumber = _PageCount Then
       Me.b_next.Enabled = False
       Me.b_previous.Enabled = True
@@ -527,6 +533,8 @@ Public Class frmInsertPlaceholder
       _Worksheets = Workbook.Worksheets
       If Not Workbook.NamedRanges Is Nothing Then
         _NamedRanges = Workbook.NamedRanges
+      Else
+        _NamedRanges = Nothing
       End If
 
       Workbook = Nothing
@@ -756,6 +764,13 @@ Public Class frmInsertPlaceholder
 
     If _NamedRanges IsNot Nothing Then
 
+      ' Put the named range tab back if it was taken out for an earlier workbook
+      If _TabPageNamedRanges IsNot Nothing Then
+        Me.tc_table.TabPages.Insert(1, _TabPageNamedRanges)
+        _TabPageNamedRanges = Nothing
+      End If
+      Me.lboNamedRanges.Enabled = True
+
       With Me.lboNamedRanges
         ' Clears any old selection before the list is rebound to the new workbook's ranges.
         .ClearSelected()
@@ -767,7 +782,10 @@ Public Class frmInsertPlaceholder
       Me.lboNamedRanges.Enabled = False
 
       ' Remove NamedRanges
-      Me.tc_table.TabPages(1).Hide()
+      If _TabPageNamedRanges Is Nothing Then
+        _TabPageNamedRanges = Me.tc_table.TabPages(1)
+        Me.tc_table.TabPages.Remove(_TabPageNamedRanges)
+      End If
 
     End If
 
@@ -1237,7 +1255,7 @@ Public Class frmInsertPlaceholder
       'Get the active WordEditor and type the placeholder into it
       Try
         ' Types the placeholder at the current selection of the mail's Word editor.
-        CType(_insp.WordEditor.Application, Word.Application).Selection.TypeText(GetPlaceHolder(Record.ColumnName))
+        CType(_insp.WordEditor, Word.Document).Windows(1).Selection.TypeText(GetPlaceHolder(Record.ColumnName))
       Catch ex As Exception
         MessageBox.Show(ex.Message, "Serienmail", MessageBoxButtons.OK, MessageBoxIcon.Information)
       End Try
@@ -1570,6 +1588,9 @@ Public Class frmInsertPlaceholder
     If Me.lboMRU.Items.Count = 0 Then
       Me.tsmDeleteFromMru.Enabled = False
       Me.tsmOpenWorkbook.Enabled = False
+    Else
+      Me.tsmDeleteFromMru.Enabled = True
+      Me.tsmOpenWorkbook.Enabled = True
     End If
 
   End Sub

@@ -232,11 +232,13 @@ Public Class frmInsertPlaceholder
         p_container.Controls(_cPanel & _PageNumber.ToString).BringToFront()
 
         ' Page 1 only allows Next. The last page allows Previous and Insert and turns Cancel into
-        ' Close. A middle page allows both directions and turns Close back into Cancel.
+        ' Close. Page 1 and a middle page turn Close back into Cancel; a middle page allows both
+        ' directions.
         If _PageNumber = 1 Then
             b_next.Enabled = True
             b_previous.Enabled = False
             btnInsert.Enabled = False
+            b_cancel.Text = _ButtonCancelText
         ElseIf _PageNumber = _PageCount Then
             b_next.Enabled = False
             b_previous.Enabled = True
@@ -885,8 +887,8 @@ Public Class frmInsertPlaceholder
     End Function
 
     ''' <summary>
-    ''' Types the placeholder at the current selection of the Word application behind Mail's
-    ''' inspector. The check beforehand passes as soon as any open inspector shows a mail item.
+    ''' Types the placeholder at the current selection of the window of Mail's inspector. The check
+    ''' beforehand passes as soon as any open inspector shows a mail item.
     ''' </summary>
     Private Sub InsertPlaceholderInEmailText(ByRef Record As clsRecord)
 
@@ -894,7 +896,7 @@ Public Class frmInsertPlaceholder
             'Inspector aus globaler Variable auslesen
             If _insp Is Nothing Then _insp = _Mail.GetInspector
             Try
-                CType(_insp.WordEditor.Application, Word.Application).Selection.TypeText(GetPlaceHolder(Record.ColumnName))
+                CType(_insp.WordEditor, Word.Document).Windows(1).Selection.TypeText(GetPlaceHolder(Record.ColumnName))
             Catch ex As Exception
                 System.Windows.Forms.MessageBox.Show(ex.Message, "Serienmail", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End Try

@@ -312,11 +312,13 @@ Partial Public Class frmSerienmail
 
     Private Sub lboMRU_MouseDown(sender As Object, e As MouseEventArgs) Handles lboMRU.MouseDown
 
-        ' An empty list disables both context menu items. Nothing in this handler enables them
-        ' again.
+        ' An empty list disables both context menu items; a list with entries enables them again.
         If lboMRU.Items.Count = 0 Then
             tsmDeleteFromMru.Enabled = False
             tsmOpenWorkbook.Enabled = False
+        Else
+            tsmDeleteFromMru.Enabled = True
+            tsmOpenWorkbook.Enabled = True
         End If
 
     End Sub

@@ -14,10 +14,10 @@ Namespace Microsoft.Office.Interop.Word
 
         Friend Sub New(insp As Outlook.Inspector)
             Inspector = insp
-            Application = New Application(Me)
+            Windows = New Windows(Me)
         End Sub
 
-        Public ReadOnly Property Application As Application
+        Public ReadOnly Property Windows As Windows
 
         ' Spelling isn't checked here: the collection is always empty.
         Public ReadOnly Property SpellingErrors As New ProofreadingErrors
@@ -91,7 +91,22 @@ Namespace Microsoft.Office.Interop.Word
         End Function
     End Class
 
-    Public Class Application
+    ' A mail has one window, the inspector's: Windows(1).
+    Public Class Windows
+        Private ReadOnly _doc As Document
+
+        Friend Sub New(doc As Document)
+            _doc = doc
+        End Sub
+
+        Default Public ReadOnly Property Item(Index As Object) As Window
+            Get
+                Return New Window(_doc)
+            End Get
+        End Property
+    End Class
+
+    Public Class Window
         Friend Sub New(doc As Document)
             Selection = New Selection(doc)
         End Sub
