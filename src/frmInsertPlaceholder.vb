@@ -43,8 +43,8 @@ Public Class frmInsertPlaceholder
     ''' </summary>
     Private _Worksheets As List(Of String)
     ''' <summary>
-    ''' Named ranges of the workbook. The field is only assigned when clsWorkbook reports a list, so
-    ''' it stays Nothing as long as no workbook has reported any.
+    ''' Named ranges of the workbook. The field is assigned on every read of a workbook, so it is
+    ''' Nothing when the current workbook reports no list.
     ''' </summary>
     Private _NamedRanges As List(Of String)
     ''' <summary>
@@ -388,7 +388,7 @@ Public Class frmInsertPlaceholder
             With New clsWorkbook(tboWorkbook.Text)
                 .GetTables()
                 _Worksheets = .Worksheets
-                If .NamedRanges IsNot Nothing Then _NamedRanges = .NamedRanges
+                _NamedRanges = .NamedRanges
 
             End With
         Catch ex As Exception
@@ -576,10 +576,13 @@ Public Class frmInsertPlaceholder
 
         If _NamedRanges IsNot Nothing Then
             With lboNamedRanges
+                .Enabled = True
                 .ClearSelected()
                 .DataSource = _NamedRanges
             End With
+            tc_table.TabPages(1).Show()
         Else
+            lboNamedRanges.DataSource = Nothing
             lboNamedRanges.Enabled = False
             tc_table.TabPages(1).Hide()
         End If
@@ -796,7 +799,7 @@ Public Class frmInsertPlaceholder
                     If lboWorksheets.SelectedIndex >= 0 Then
                         Datasource = lboWorksheets.SelectedValue.ToString() & "$"
                         If Datasource.EndsWith("$") Then
-                            .WorksheetName = clsFunctions.CutRightCharacters(_Datasource, "$")
+                            .WorksheetName = clsFunctions.CutRightCharacters(Datasource, "$")
                         Else
                             .WorksheetName = Datasource
                         End If
