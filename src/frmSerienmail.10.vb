@@ -12,6 +12,8 @@ Partial Public Class frmSerienmail
             ' NamedRanges can be Nothing. PrepareTables then disables that tab.
             If (tables.NamedRanges IsNot Nothing) Then
                 _NamedRanges = tables.NamedRanges
+            Else
+                _NamedRanges = Nothing
             End If
             tables = Nothing
         Catch ex As Exception
