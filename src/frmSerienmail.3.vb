@@ -227,12 +227,12 @@ Partial Public Class frmSerienmail
     ''' <remarks></remarks>
     Private Function GetPlaceholders() As Boolean
 
-        ' flag1 to flag3 start as True, so an empty subject or body part counts as passing.
+        ' flag1 to flag4 start as True, so an empty subject or body part counts as passing.
         Dim flag As Boolean = True
         Dim flag1 As Boolean = True
         Dim flag2 As Boolean = True
         Dim flag3 As Boolean = True
-        Dim flag4 As Boolean
+        Dim flag4 As Boolean = True
 
         'Subject
         If Not String.IsNullOrEmpty(_Mail.Subject) Then
@@ -412,7 +412,7 @@ Partial Public Class frmSerienmail
         If lrec.FindPlaceholders > 0 Then
             _PlaceholderSubject = New clsPlaceholders
             _PlaceholderSubject = lrec.Placeholders
-            flag = lrec.MissingPlaceholder
+            flag = Not lrec.MissingPlaceholder
         End If
 
         lrec = Nothing
@@ -500,18 +500,18 @@ Partial Public Class frmSerienmail
 
             If _PlaceholderHtml IsNot Nothing Then
 
-                ' Names are compared only when the text holds more placeholders than the HTML. For
-                ' example, text {A, B, C} against HTML {A, B} flags C, while equal counts return
-                ' True without any comparison.
-                If _PlaceholderText.Count > _PlaceholderHtml.Count Then
+                ' Every text placeholder name is looked up in the HTML. For example, text
+                ' {A, B, C} against HTML {A, B} flags C.
+                If _PlaceholderText.Count > 0 Then
 
-                    Dim flag As Boolean = False
+                    Dim flag As Boolean = True
                     'important placeholders from body (Text) not in html-body: check formatting and spelling note
                     For Each pTextPlaceholder As clsPlaceholder In _PlaceholderText
 
                         ' Each text placeholder absent from the HTML is marked not OK with the
                         ' formatting-and-spelling note. The name test ignores case.
                         If Not ExistsPlaceholderHtml(pTextPlaceholder.PlaceholderName) Then
+                            flag = False
 
                             ' Only placeholders still marked OK are changed, so an annotation set
                             ' earlier by the checker is not overwritten.
@@ -523,8 +523,7 @@ Partial Public Class frmSerienmail
                         End If
                     Next
 
-                    ' In this branch the result is False, no matter how many names were actually
-                    ' flagged.
+                    ' The result is False as soon as one name is missing from the HTML.
                     CheckPlaceholdersFromTextAndHtml = flag
 
                 Else
@@ -1150,10 +1149,9 @@ Partial Public Class frmSerienmail
                             row.Item(_cColumnVersenden) = 0
                             row.Item(_cColumnErrorHint) = _ErrorCcAddressNotValid
                             _CountErrorRecords += 1
-                        End If
 
                         'looking for invalid address in Bcc
-                        If _ExistsColumnBcc AndAlso _
+                        ElseIf _ExistsColumnBcc AndAlso _
                             Not row.Item(_cColumnBcc) Is DBNull.Value AndAlso _
                                 Not CheckEmailAddress(row.Item(_cColumnBcc).ToString.Trim, _EmailDelimiter) Then
 

@@ -212,7 +212,8 @@ Public Class SerienmailTests
 
     <Fact>
     Public Sub BadAddressesAreErrorRowsAndRepeatedAddressesDuplicates()
-        Dim form = Wizard(Workbook("EMail;Cc", "eva@example.org;", "kein-at;", "max@example.org;falsch", "EVA@example.org;", ";ok@example.org"), "Hallo", "Text", 4)
+        ' Cc and Bcc both bad in one row: one error row, with the Cc hint.
+        Dim form = Wizard(Workbook("EMail;Cc;Bcc", "eva@example.org;;", "kein-at;;", "max@example.org;falsch;auch-falsch", "EVA@example.org;;", ";ok@example.org;"), "Hallo", "Text", 4)
         Dim field = Function(name As String) CStr(GetType(frmSerienmail).GetField(name, Flags).GetValue(form))
 
         Assert.Equal({"0", "-1", "-1", "0", "-1"}, Column(form, "ErrorInRow"))
@@ -220,6 +221,7 @@ Public Class SerienmailTests
         Assert.Equal({"-1", "0", "0", "-1", "0"}, Column(form, "SendEmail"))
         Assert.Equal({"1", "0", "0", "1", "0"}, Column(form, "Duplicate"))
         Assert.Equal(3, [Call](form, "GetProtocolErrors"))
+        Assert.Equal("3", field("_CountErrorRecords"))
         form.Close()
     End Sub
 
