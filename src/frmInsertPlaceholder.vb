@@ -809,12 +809,14 @@ Public Class frmInsertPlaceholder
                 End If
 
                 'Find range of records in excel workbook and find unvisible rows, if any
-                If .GetRangeOfRecords() AndAlso .GetUnvisibleRecods() Then
-                    _UnvisibleRecords = .UnvisibleRecords
-                    Success = True
-                End If
-
-                .CloseWorkbook()
+                Try
+                    If .GetRangeOfRecords() AndAlso .GetUnvisibleRecods() Then
+                        _UnvisibleRecords = .UnvisibleRecords
+                        Success = True
+                    End If
+                Finally
+                    .CloseWorkbook()
+                End Try
             End With
 
             System.Windows.Forms.Cursor.Current = Cursors.Default

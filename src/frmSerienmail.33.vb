@@ -463,12 +463,14 @@ Partial Public Class frmSerienmail
                 End If
 
                 ' get range, and search for hidden records 
-                If (.GetRangeOfRecords AndAlso .GetUnvisibleRecods()) Then
-                    _UnvisibleRecords = .UnvisibleRecords
-                    Success = True
-                End If
-
-                .CloseWorkbook()
+                Try
+                    If (.GetRangeOfRecords AndAlso .GetUnvisibleRecods()) Then
+                        _UnvisibleRecords = .UnvisibleRecords
+                        Success = True
+                    End If
+                Finally
+                    .CloseWorkbook()
+                End Try
             End With
 
             Cursor.Current = Cursors.Default
@@ -564,9 +566,9 @@ Partial Public Class frmSerienmail
                     _ToRecordNumber = .ToRecordNumber
 
                     ChangeStatusByRecordNumber()
-
-                    .Dispose()
                 End If
+
+                .Dispose()
             End With
         Else
             MessageBox.Show(NoFilter, "Serienmail", MessageBoxButtons.OK, MessageBoxIcon.Information)

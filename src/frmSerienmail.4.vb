@@ -567,13 +567,15 @@ Partial Public Class frmSerienmail
                     End If
                 End If
 
-                If .GetRangeOfRecords AndAlso .GetUnvisibleRecods() Then
-                    _UnvisibleRecords = .UnvisibleRecords
+                Try
+                    If .GetRangeOfRecords AndAlso .GetUnvisibleRecods() Then
+                        _UnvisibleRecords = .UnvisibleRecords
 
-                    returncode = True
-                End If
-
-                .CloseWorkbook()
+                        returncode = True
+                    End If
+                Finally
+                    .CloseWorkbook()
+                End Try
             End With
 
             ' The wait cursor is reset on both the normal path and the exception path, so the form
