@@ -655,9 +655,9 @@ Partial Public Class frmSerienmail
                 _ToRecordNumber = oFilterRecords.ToRecordNumber
 
                 ChangeStatusByRecordNumber()
-
-                oFilterRecords.Dispose()
             End If
+
+            oFilterRecords.Dispose()
 
             oFilterRecords = Nothing
         Else
