@@ -97,19 +97,24 @@ Public Class frmSysteminfo
         Dim strProperty As String
 
         ' WMI-Klasse durchsuchen
-        Dim mosOS As New ManagementObjectSearcher("SELECT * FROM win32_OperatingSystem")
+        Using mosOS As New ManagementObjectSearcher("SELECT * FROM win32_OperatingSystem")
 
-        ' Liste aller Objekte der WMI-Klasse abrufen
-        objOSSet = mosOS.Get()
+            ' Liste aller Objekte der WMI-Klasse abrufen
+            objOSSet = mosOS.Get()
 
-        strProperty = ""
+            Using objOSSet
 
-        ' Informationen auslesen
-        For Each objOS In objOSSet
-            ' Each instance's value is followed by "|", so two instances would give "A|B|" before
-            ' trimming. A property that is Nothing makes ToString throw.
-            strProperty = strProperty & objOS(sProperty).ToString() & "|"
-        Next
+                strProperty = ""
+
+                ' Informationen auslesen
+                For Each objOS In objOSSet
+                    ' Each instance's value is followed by "|", so two instances would give "A|B|" before
+                    ' trimming. A property that is Nothing makes ToString throw.
+                    strProperty = strProperty & objOS(sProperty).ToString() & "|"
+                Next
+
+            End Using
+        End Using
 
         ' Removes the trailing "|". If WMI returns no instance, the string is still empty and
         ' Substring(0, -1) throws, which ends the Load handler in its Catch block.
@@ -172,7 +177,7 @@ Public Class frmSysteminfo
 
         Dim path = Assembly.GetExecutingAssembly.GetName().CodeBase
         If path.StartsWith("file:///", StringComparison.CurrentCultureIgnoreCase) Then path = path.Substring(Len("file:///"))
-        Return path
+        Return IO.Path.GetDirectoryName(path)
 
     End Function
 
