@@ -130,15 +130,21 @@ Public Class frmSysteminfo
         Dim objAttribute As ManagementObject
         Dim sResult As String = ""
 
-        Dim objQuery As New ManagementObjectSearcher("SELECT * FROM win32_OperatingSystem")
+        Using objQuery As New ManagementObjectSearcher("SELECT * FROM win32_OperatingSystem")
 
-        objItemCollection = objQuery.Get
+            objItemCollection = objQuery.Get
 
-        For Each objAttribute In objItemCollection
+            Using objItemCollection
 
-            sResult = sResult & objAttribute(sProperty).ToString & "|"
+                For Each objAttribute In objItemCollection
 
-        Next objAttribute
+                    sResult = sResult & objAttribute(sProperty).ToString & "|"
+
+                Next objAttribute
+
+            End Using
+
+        End Using
 
         sResult = sResult.Substring(0, sResult.Length - 1)
 
@@ -211,10 +217,10 @@ Public Class frmSysteminfo
         sAppDirectory = Reflection.Assembly.GetExecutingAssembly.GetName().CodeBase
         sLocRemoveString = "file:///"
         If (sAppDirectory.StartsWith(sLocRemoveString, StringComparison.CurrentCultureIgnoreCase)) Then
-            sAppDirectory = sAppDirectory.Substring(Len(sLocRemoveString))
+            sAppDirectory = New Uri(sAppDirectory).LocalPath
         End If
 
-        Return sAppDirectory
+        Return IO.Path.GetDirectoryName(sAppDirectory)
 
     End Function
 

@@ -24,6 +24,7 @@ Public Class InfoTests
             Assert.Equal("1", form.tboCountAccounts.Text)
             Assert.Equal("anwender@localhost", form.tboSmtpAddressFirstAccount.Text)
             Assert.Equal("POP3", form.tboAccountTypeFirstAccount.Text)
+            Assert.Equal(Path.GetDirectoryName(GetType(Serienmail.Ribbon).Assembly.Location), form.tboAppDirectory.Text)
         End Using
     End Sub
 
