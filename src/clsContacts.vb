@@ -352,11 +352,11 @@ Public Class clsContacts
     If Not String.IsNullOrEmpty(itm.Email1Address) Then
         ' Only the first non-empty slot, checked in the order 1, 2, 3, is used; each helper
         ' turns an Exchange address into its SMTP form where it can.
-        _Values(_Counter, _cMaxContacts) = GetContactEmailAddress1(itm)
+        _Values(_Counter, 10) = GetContactEmailAddress1(itm)
     ElseIf Not String.IsNullOrEmpty(itm.Email2Address) Then
-        _Values(_Counter, _cMaxContacts) = GetContactEmailAddress2(itm)
+        _Values(_Counter, 10) = GetContactEmailAddress2(itm)
     ElseIf Not String.IsNullOrEmpty(itm.Email3Address) Then
-        _Values(_Counter, _cMaxContacts) = GetContactEmailAddress3(itm)
+        _Values(_Counter, 10) = GetContactEmailAddress3(itm)
     End If
 
     ' The greeting works from the raw title, before the salutation words are stripped.
