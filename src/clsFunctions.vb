@@ -984,7 +984,7 @@ Public Class clsFunctions
     ''' liefert die EmailAdresse des Absenders
     ''' </summary>
     ''' <returns>Emailadresse oder Nothing</returns>
-    ''' <remarks ID="2.0.1.9" issue="#225">im MAPI-Namespace die Eigenschaft OutlookAddress ausnutzen - zusätzliche Prüfungen auf gültige Emailadressen</remarks>
+    ''' <remarks ID="2.0.1.9">im MAPI-Namespace die Eigenschaft OutlookAddress ausnutzen - zusätzliche Prüfungen auf gültige Emailadressen</remarks>
     Public Shared Function GetEmailAddress() As String
         ' The result starts as "", which is what comes back when there is no account or when any
         ' Outlook call fails before a value is assigned.
