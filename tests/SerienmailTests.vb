@@ -3,7 +3,7 @@ Imports ClosedXML.Excel
 Imports Serienmail
 
 ''' <summary>
-''' Job 1 (serial mail from a worksheet): the wizard frmSerienmail driven through its own Next
+''' Serial mail from a worksheet: the wizard frmSerienmail driven through its own Next
 ''' handler and sending code, then the rules it rests on.
 ''' </summary>
 Public Class SerienmailTests
