@@ -643,7 +643,6 @@ Public Class frmInsertPlaceholder
             .Expression = _Mail.Subject
             .Columns = _lstColumns
             If .FindPlaceholders() > 0 Then
-                _PlaceholderSubject = New clsPlaceholders
                 _PlaceholderSubject = .Placeholders
                 MissingPlaceholder = .MissingPlaceholder
             End If
@@ -663,12 +662,10 @@ Public Class frmInsertPlaceholder
             If .FindPlaceholders() > 0 Then
                 Select Case MailRange
                     Case enMailRange.Subject
-                        _PlaceholderSubject = New clsPlaceholders
                         _PlaceholderSubject = .Placeholders
 
                         _LinksSubject = .Links
                     Case enMailRange.Text
-                        _PlaceholderText = New clsPlaceholders
                         _PlaceholderText = .Placeholders
 
                         _LinksText = .Links

@@ -410,7 +410,6 @@ Partial Public Class frmSerienmail
         ' FindPlaceholders returns the number found. The collection and the flag are taken over
         ' only when it is above zero.
         If lrec.FindPlaceholders > 0 Then
-            _PlaceholderSubject = New clsPlaceholders
             _PlaceholderSubject = lrec.Placeholders
             flag = Not lrec.MissingPlaceholder
         End If
@@ -457,19 +456,16 @@ Partial Public Class frmSerienmail
             Select Case MailRange
                 Case enMailRange.Subject
 
-                    _PlaceholderSubject = New clsPlaceholders
                     _PlaceholderSubject = lplaceholder.Placeholders
                     _LinksSubject = lplaceholder.Links
 
                 Case enMailRange.Text
 
-                    _PlaceholderText = New clsPlaceholders
                     _PlaceholderText = lplaceholder.Placeholders
                     _LinksText = lplaceholder.Links
 
                 Case enMailRange.Html
 
-                    _PlaceholderHtml = New clsPlaceholders
                     _PlaceholderHtml = lplaceholder.Placeholders
                     _LinksHtml = lplaceholder.Links
 
