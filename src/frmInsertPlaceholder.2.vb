@@ -55,11 +55,6 @@ Public Class frmInsertPlaceholder
   Private _NamedRanges As List(Of String)
 
   ''' <summary>
-  ''' Holds the named ranges tab page while it is taken out of tc_table
-  ''' </summary>
-  Private _TabPageNamedRanges As TabPage
-
-  ''' <summary>
   ''' Saves the recipients read from the selected datasource
   ''' </summary>
   Private _dtRecipients As DataTable
@@ -765,10 +760,7 @@ Public Class frmInsertPlaceholder
     If _NamedRanges IsNot Nothing Then
 
       ' Put the named range tab back if it was taken out for an earlier workbook
-      If _TabPageNamedRanges IsNot Nothing Then
-        Me.tc_table.TabPages.Insert(1, _TabPageNamedRanges)
-        _TabPageNamedRanges = Nothing
-      End If
+      If Not Me.tc_table.TabPages.Contains(Me.tpNamedRanges) Then Me.tc_table.TabPages.Insert(1, Me.tpNamedRanges)
       Me.lboNamedRanges.Enabled = True
 
       With Me.lboNamedRanges
@@ -782,10 +774,7 @@ Public Class frmInsertPlaceholder
       Me.lboNamedRanges.Enabled = False
 
       ' Remove NamedRanges
-      If _TabPageNamedRanges Is Nothing Then
-        _TabPageNamedRanges = Me.tc_table.TabPages(1)
-        Me.tc_table.TabPages.Remove(_TabPageNamedRanges)
-      End If
+      Me.tc_table.TabPages.Remove(Me.tpNamedRanges)
 
     End If
 

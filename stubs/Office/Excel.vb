@@ -287,8 +287,9 @@ Namespace Microsoft.Office.Interop.Excel
         End Property
 
         Public Function Offset(Optional RowOffset As Object = Nothing, Optional ColumnOffset As Object = Nothing) As Range
-            Return New Range(XL.Worksheet.Range(XL.RangeAddress.FirstAddress.RowNumber + CInt(RowOffset), XL.RangeAddress.FirstAddress.ColumnNumber + CInt(ColumnOffset),
-                XL.RangeAddress.LastAddress.RowNumber + CInt(RowOffset), XL.RangeAddress.LastAddress.ColumnNumber + CInt(ColumnOffset)))
+            Dim a = XL.RangeAddress
+            Dim r = CInt(RowOffset), c = CInt(ColumnOffset)
+            Return New Range(XL.Worksheet.Range(a.FirstAddress.RowNumber + r, a.FirstAddress.ColumnNumber + c, a.LastAddress.RowNumber + r, a.LastAddress.ColumnNumber + c))
         End Function
 
         Public Function Resize(Optional RowSize As Object = Nothing, Optional ColumnSize As Object = Nothing) As Range
