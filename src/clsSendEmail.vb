@@ -1295,11 +1295,12 @@ Public Class clsSendEmail
     Private Function GetCurrentLink(ByVal LinkNumber As Integer) As clsLink
 
         ' The function name serves as the loop variable; Exit Function returns the first link
-        ' whose LinkNumber matches.
+        ' whose LinkNumber matches, Nothing when none does.
         GetCurrentLink = Nothing
         For Each GetCurrentLink In _LinksText
             If GetCurrentLink.LinkNumber = LinkNumber Then Exit Function
         Next
+        GetCurrentLink = Nothing
 
     End Function
 

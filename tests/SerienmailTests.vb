@@ -259,6 +259,18 @@ Public Class SerienmailTests
     End Sub
 
     <Fact>
+    Public Sub LinkPlaceholderWithoutItsLinkFailsItsRow()
+        ' The column "Link 1" is a placeholder of its own, read as link number 1; only Link2 is a link.
+        Dim form = Wizard(Workbook("EMail;Link 1;Link2_Text;Link2_Adresse", "eva@example.org;x;Seite;https://example.org"), "Hallo", "%%Link 1%% %%Link2%%", 5)
+        AddIn.ClearOutbox()
+        [Call](form, "SendEmails")
+        form.Close()
+
+        Assert.Empty(AddIn.SentMails())
+        Assert.Equal(Serienmail.My.Resources.clsSendEmailStrings.PlaceholderNoLinkInfo.Replace("%", "Link 1"), Column(form, "ErrorHint")(0))
+    End Sub
+
+    <Fact>
     Public Sub DemoVersionReadsAtMostTenRows()
         ' The start checks the licence asynchronously; the licence server can't be reached, so the
         ' state becomes one the wizard treats as demo.
